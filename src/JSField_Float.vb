@@ -262,11 +262,11 @@ Public Class JSField_Float
         Try
             ' A record written for another data type leaves every setting of this field untouched.
             If JSSettings.ReadSettingFromSettingString(strInput, "DataType", "") <> "Float" Then
-                Me.LoadStatus = JSBase.enumLoadStatus.lsWrongType
+                Me.LoadStatus = enumLoadStatus.lsConflict
                 Me.LoadStatusDetails = "Database defines field as Float type, Profile defines field as " & JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
                 Exit Sub
             End If
-            Me.LoadStatus = JSBase.enumLoadStatus.lsLoaded
+            Me.LoadStatus = enumLoadStatus.lsLoaded
             ' GenType is stored as the enum's integer value.
             Me.GenType = CType(CType(JSSettings.ReadSettingFromSettingString(strInput, "GenType", ""), Integer), JSField.enumFillTypes)
             ' A missing or non-numeric value makes the conversion throw. Settings converted before

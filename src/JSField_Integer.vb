@@ -238,11 +238,11 @@ Public Class JSField_Integer
         Try
             ' A profile record for another data type leaves every setting of this field unchanged.
             If JSSettings.ReadSettingFromSettingString(strInput, "DataType", "") <> "Integer" Then
-                Me.LoadStatus = JSBase.enumLoadStatus.lsWrongType
+                Me.LoadStatus = enumLoadStatus.lsConflict
                 Me.LoadStatusDetails = "Database defines field as Integer type, Profile defines field as " & JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
                 Exit Sub
             End If
-            Me.LoadStatus = JSBase.enumLoadStatus.lsLoaded
+            Me.LoadStatus = enumLoadStatus.lsLoaded
             ' GenType is stored as the enum's integer value.
             Me.GenType = CType(CType(JSSettings.ReadSettingFromSettingString(strInput, "GenType", ""), Integer), JSField.enumFillTypes)
             ' A missing or non-numeric value makes the conversion throw. Settings read before it

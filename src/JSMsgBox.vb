@@ -84,9 +84,9 @@ Public NotInheritable Class JSUIControl
                         If ctl.Name = "grpStatus" Then
                             ' The image files are read from the application folder at run time. A
                             ' missing file throws here.
-                            grp.BackgroundImage = System.Drawing.Image.FromFile(Application.StartupPath + "\Dark_Blue_Sandpaper.jpg")
+                            grp.BackgroundImage = System.Drawing.Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "Dark_Blue_Sandpaper.jpg"))
                         Else
-                            grp.BackgroundImage = System.Drawing.Image.FromFile(Application.StartupPath + "\Light_Blue_Sandpaper.jpg")
+                            grp.BackgroundImage = System.Drawing.Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "Light_Blue_Sandpaper.jpg"))
                         End If
                         grp.ForeColor = Color.Black
                         grp = Nothing
@@ -172,19 +172,19 @@ Public NotInheritable Class JSUIControl
                         Dim tbp As TabPage
                         tbp = ctl
                         tbp.BackColor = Color.SlateGray
-                        tbp.BackgroundImage = System.Drawing.Image.FromFile(Application.StartupPath + "\Light_Blue_Sandpaper.jpg")
+                        tbp.BackgroundImage = System.Drawing.Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "Light_Blue_Sandpaper.jpg"))
                         tbp = Nothing
                     Case "TabControl"
                         Dim tbc As TabControl
                         tbc = ctl
                         tbc.BackColor = Color.SlateGray
-                        tbc.BackgroundImage = System.Drawing.Image.FromFile(Application.StartupPath + "\Light_Blue_Sandpaper.jpg")
+                        tbc.BackgroundImage = System.Drawing.Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "Light_Blue_Sandpaper.jpg"))
                         tbc = Nothing
                     Case "PictureBox"
                         Dim pic As PictureBox
                         pic = ctl
                         pic.BackColor = Color.SlateGray
-                        pic.BackgroundImage = System.Drawing.Image.FromFile(Application.StartupPath + "\Light_Blue_Sandpaper.jpg")
+                        pic.BackgroundImage = System.Drawing.Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "Light_Blue_Sandpaper.jpg"))
                         pic = Nothing
                 End Select
             Next
@@ -522,4 +522,106 @@ Public NotInheritable Class JSSupportDB
         End Try
     End Function
 
+End Class
+
+''' <summary>
+''' The program's message dialog. One instance may be shown again with other text. It applies no
+''' colour scheme that could fail, since TFError reports errors through it.
+''' </summary>
+Public Class JSMessageBox
+    Inherits System.Windows.Forms.Form
+
+    Public Enum JSMBButtonCombos
+        Ok
+        OkCancel
+        YesNo
+        YesNoCancel
+    End Enum
+    Public Enum JSMBIcons
+        None
+        Information
+        Question
+        Exclamation
+    End Enum
+    Public Enum JSMBReturns
+        jsmbOk
+        jsmbCancel
+        jsmbYes
+        jsmbNo
+        jsmbAbort
+    End Enum
+
+    Private m_lblText As New Label
+    Private m_picIcon As New PictureBox
+    Private m_pnlButtons As New FlowLayoutPanel
+    Private m_enumReturn As JSMBReturns
+
+    Public Sub New()
+        MyBase.New()
+        Me.FormBorderStyle = FormBorderStyle.FixedDialog
+        Me.StartPosition = FormStartPosition.CenterScreen
+        Me.MinimizeBox = False
+        Me.MaximizeBox = False
+        Me.ShowInTaskbar = False
+        Me.AutoSize = True
+        Me.AutoSizeMode = AutoSizeMode.GrowAndShrink
+        m_picIcon.SetBounds(12, 12, 32, 32)
+        m_lblText.AutoSize = True
+        m_lblText.MaximumSize = New Size(480, 0)
+        m_lblText.Location = New Point(56, 12)
+        m_pnlButtons.AutoSize = True
+        m_pnlButtons.FlowDirection = FlowDirection.RightToLeft
+        Me.Controls.AddRange(New Control() {m_picIcon, m_lblText, m_pnlButtons})
+    End Sub
+
+    Public Overloads Function ShowDialog(ByVal strText As String, ByVal strCaption As String, ByVal enumButtons As JSMBButtonCombos, ByVal enumIcon As JSMBIcons) As JSMBReturns
+        Me.Text = strCaption
+        m_lblText.Text = strText
+        Select Case enumIcon
+            Case JSMBIcons.Information : m_picIcon.Image = SystemIcons.Information.ToBitmap
+            Case JSMBIcons.Question : m_picIcon.Image = SystemIcons.Question.ToBitmap
+            Case JSMBIcons.Exclamation : m_picIcon.Image = SystemIcons.Exclamation.ToBitmap
+            Case Else : m_picIcon.Image = Nothing
+        End Select
+        m_pnlButtons.Controls.Clear()
+        Me.AcceptButton = Nothing
+        Me.CancelButton = Nothing
+        ' Closing the box answers Cancel where there is one; a Yes/No box can only be answered.
+        Me.ControlBox = (enumButtons <> JSMBButtonCombos.YesNo)
+        Select Case enumButtons
+            Case JSMBButtonCombos.Ok
+                m_enumReturn = JSMBReturns.jsmbOk
+                Me.CancelButton = AddButton("&Ok", JSMBReturns.jsmbOk)
+            Case JSMBButtonCombos.OkCancel
+                m_enumReturn = JSMBReturns.jsmbCancel
+                Me.CancelButton = AddButton("&Cancel", JSMBReturns.jsmbCancel)
+                AddButton("&Ok", JSMBReturns.jsmbOk)
+            Case JSMBButtonCombos.YesNo
+                m_enumReturn = JSMBReturns.jsmbNo
+                AddButton("&No", JSMBReturns.jsmbNo)
+                AddButton("&Yes", JSMBReturns.jsmbYes)
+            Case Else
+                m_enumReturn = JSMBReturns.jsmbCancel
+                Me.CancelButton = AddButton("&Cancel", JSMBReturns.jsmbCancel)
+                AddButton("&No", JSMBReturns.jsmbNo)
+                AddButton("&Yes", JSMBReturns.jsmbYes)
+        End Select
+        m_pnlButtons.Location = New Point(56, Math.Max(m_lblText.PreferredSize.Height, 32) + 24)
+        Me.ShowDialog()
+        Return m_enumReturn
+    End Function
+
+    Private Function AddButton(ByVal strText As String, ByVal enumReturn As JSMBReturns) As Button
+        Dim btn As New Button
+        btn.Text = strText
+        btn.Tag = enumReturn
+        AddHandler btn.Click, AddressOf Button_Click
+        m_pnlButtons.Controls.Add(btn)
+        Return btn
+    End Function
+
+    Private Sub Button_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        m_enumReturn = CType(CType(sender, Button).Tag, JSMBReturns)
+        Me.DialogResult = DialogResult.OK
+    End Sub
 End Class

@@ -327,7 +327,7 @@ Public Class JSParameter_Float
       Dim indx As Integer
 
       If JSSettings.ReadSettingFromSettingString(strInput, "DataType", "") <> "Float" Then
-        LoadStatus = JSParameter.LoadStatuses.lsParameterDifferentType
+        LoadStatus = enumLoadStatus.lsConflict
         LoadStatusDetails = "Database defines parameter as Float type, " & _
                             "Profile defines parameter as " & _
                             JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
@@ -336,7 +336,7 @@ Public Class JSParameter_Float
         GoTo Err
       End If
 
-      LoadStatus = JSParameter.LoadStatuses.lsParameterLoaded
+      LoadStatus = enumLoadStatus.lsLoaded
       GenType = CType(JSSettings.ReadSettingFromSettingString(strInput, "GenType", ""), JSParameter.enumFillTypes)
 
       m_randomMin = CDbl(JSSettings.ReadSettingFromSettingString(strInput, "RandomMin", ""))

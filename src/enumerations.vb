@@ -582,3 +582,16 @@ Public NotInheritable Class JSUtilities
     End Function
 
 End Class
+''' <summary>How a table, field, procedure or parameter read from the database matched the profile.</summary>
+Public Enum enumLoadStatus As Integer
+    ''' <summary>In the database but not in the profile.</summary>
+    lsNotRead = 1
+    ''' <summary>Matched with the profile.</summary>
+    lsRead = 2
+    lsLoaded = 2
+    lsLoadedOK = 2
+    ''' <summary>The profile defines it differently; the details say how.</summary>
+    lsConflict = 3
+    lsError = 3
+    lsDiscrepant = 3
+End Enum

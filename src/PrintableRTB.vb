@@ -1,0 +1,29 @@
+Imports System.Drawing.Printing
+
+''' <summary>A RichTextBox that prints its text page by page.</summary>
+Public Class PrintableRTB
+    Inherits System.Windows.Forms.RichTextBox
+
+    ''' <summary>Draws the text from charFrom up to charTo that fits inside the page's margins
+    ''' (or only measures it) and returns the first character of the next page.</summary>
+    Public Function FormatRange(ByVal measureOnly As Boolean, ByVal e As PrintPageEventArgs, ByVal charFrom As Integer, ByVal charTo As Integer) As Integer
+        Dim strText As String = Me.Text
+        charTo = Math.Min(charTo, strText.Length)
+        If charFrom >= charTo Then Return charTo
+        strText = strText.Substring(charFrom, charTo - charFrom)
+        Dim fmtPage As New StringFormat(StringFormatFlags.LineLimit)
+        Dim intFitted As Integer
+        Dim intLines As Integer
+        e.Graphics.MeasureString(strText, Me.Font, New SizeF(e.MarginBounds.Width, e.MarginBounds.Height), fmtPage, intFitted, intLines)
+        ' A page always takes at least one character, so printing ends.
+        If intFitted < 1 Then intFitted = 1
+        If Not measureOnly Then
+            e.Graphics.DrawString(strText.Substring(0, intFitted), Me.Font, Brushes.Black, e.MarginBounds, fmtPage)
+        End If
+        Return charFrom + intFitted
+    End Function
+
+    ''' <summary>Ends a print job. Nothing is cached between pages, so there is nothing to free.</summary>
+    Public Sub FormatRangeDone()
+    End Sub
+End Class
