@@ -1,0 +1,49 @@
+Imports System.Linq
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>Test helper: answers the modal dialogs that the code under test opens. While Run's
+''' action goes, a timer hands each modal form, every time it is shown, to the answer.</summary>
+Public NotInheritable Class ModalDialogs
+    Private Sub New()
+    End Sub
+
+    Public Shared Sub Run(ByVal action As Action, ByVal answer As Action(Of Form))
+        Dim answered As New HashSet(Of Form)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick,
+            Sub()
+                For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                    If Not frm.Visible Then
+                        answered.Remove(frm)
+                    ElseIf frm.Modal AndAlso answered.Add(frm) Then
+                        answer(frm)
+                    End If
+                Next
+            End Sub
+        tmr.Start()
+        Try
+            action()
+        Finally
+            tmr.Stop()
+            tmr.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>The text a JSMessageBox shows.</summary>
+    Public Shared Function MessageText(ByVal frm As Form) As String
+        Return String.Join(vbLf, frm.Controls.OfType(Of Label)().Select(Function(l) l.Text))
+    End Function
+
+    ''' <summary>Clicks the button of the form, or of any container in it, whose text is given
+    ''' (without its &amp; mnemonic).</summary>
+    Public Shared Sub Click(ByVal frm As Control, ByVal strText As String)
+        For Each ctl As Control In frm.Controls
+            If TypeOf ctl Is Button AndAlso ctl.Text.Replace("&", "") = strText Then
+                CType(ctl, Button).PerformClick()
+                Return
+            End If
+            If ctl.Controls.Count > 0 Then Click(ctl, strText)
+        Next
+    End Sub
+End Class
