@@ -49,6 +49,7 @@ Public Module Program
             q.ExecuteNonQuery()
             tx.Commit()
         End Using
+        c.ReloadTypes() ' citext may be new
     End Sub
 End Module
 

@@ -49,7 +49,8 @@ Public Class Session
                 ' The next message can only be an ATTENTION: it cancels the running statement.
                 pending = Task.Run(Function() pipe.Read())
                 pending.ContinueWith(Sub(t)
-                                         If busy AndAlso t.Result IsNot Nothing AndAlso t.Result.Type = 6 Then
+                                         Log("next message: " & If(t.Result?.Type.ToString(), "none"))
+                                         If busy AndAlso (t.Result Is Nothing OrElse t.Result.Type = 6) Then
                                              cancelled = True
                                              Try : cmd?.Cancel() : Catch : End Try
                                          End If
@@ -122,7 +123,7 @@ Public Class Session
     Private Function Connect(pgdb As String) As NpgsqlConnection
         Dim cs As New NpgsqlConnectionStringBuilder With {.Host = PgHost, .Port = PgPort, .Username = user, .Password = pwd,
             .Database = pgdb, .SearchPath = "dbo,jsx,public", .Options = "-c DateStyle=ISO,MDY", .CommandTimeout = 0,
-            .IncludeErrorDetail = True, .ApplicationName = "SqlServerStandIn"}
+            .IncludeErrorDetail = True, .ApplicationName = "SqlServerStandIn", .Pooling = False}
         Dim c As New NpgsqlConnection(cs.ToString())
         Try
             c.Open()
@@ -626,7 +627,9 @@ Public Class Session
                         If pp.Dflt IsNot Nothing Then vars(Key(pp.Name)).Value = Eval(pp.Dflt, vars)
                     Next
                     Log($"call {p.Sch}.{p.Name}")
+                    Dim nc = noCount ' SET NOCOUNT inside a procedure ends with it
                     RunAll(p.Body, vars, True)
+                    noCount = nc
             End Select
         Catch ex As Exception
             Fail(ex, True)
