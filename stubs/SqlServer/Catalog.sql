@@ -145,6 +145,12 @@ CREATE VIEW jsx.sysusers AS SELECT oid::int AS uid, nspname::jsx.citext AS name 
 CREATE OR REPLACE FUNCTION jsx.object_id(name text, kind text DEFAULT NULL) RETURNS int LANGUAGE sql STABLE AS $$
 SELECT to_regclass(string_agg(quote_ident(lower(btrim(p, '[]"'))), '.' ORDER BY i))::oid::int
 FROM unnest(string_to_array(name, '.')) WITH ORDINALITY u(p, i) $$;
+CREATE OR REPLACE FUNCTION jsx.db_id(name text DEFAULT NULL) RETURNS int LANGUAGE sql STABLE AS $$
+SELECT oid::int FROM pg_database
+WHERE lower(datname) = lower(coalesce(CASE WHEN lower(name) = 'master' THEN 'postgres' ELSE name END, current_database())) $$;
+CREATE OR REPLACE FUNCTION jsx.db_name() RETURNS text LANGUAGE sql STABLE AS $$
+SELECT CASE current_database() WHEN 'postgres' THEN 'master' ELSE current_database() END $$;
+CREATE OR REPLACE FUNCTION jsx.scope_identity() RETURNS numeric LANGUAGE sql VOLATILE AS 'SELECT lastval()';
 CREATE OR REPLACE FUNCTION jsx.columnproperty(id int, col text, prop text) RETURNS int LANGUAGE sql STABLE AS $$
 SELECT CASE lower(prop) WHEN 'isidentity' THEN ident::int WHEN 'allowsnull' THEN nullable::int END
 FROM jsx.cols WHERE relid = id::oid AND col = $2::jsx.citext $$;
@@ -174,4 +180,4 @@ BEGIN
     IF m IS NOT NULL THEN PERFORM setval(r.s, m); END IF;
   END LOOP;
 END $$;
-COMMENT ON SCHEMA jsx IS 'jsx 1';
+COMMENT ON SCHEMA jsx IS 'jsx 2';

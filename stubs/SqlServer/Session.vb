@@ -122,7 +122,7 @@ Public Class Session
 
     Private Function Connect(pgdb As String) As NpgsqlConnection
         Dim cs As New NpgsqlConnectionStringBuilder With {.Host = PgHost, .Port = PgPort, .Username = user, .Password = pwd,
-            .Database = pgdb, .SearchPath = "dbo,jsx,public", .Options = "-c DateStyle=ISO,MDY", .CommandTimeout = 0,
+            .Database = pgdb, .SearchPath = "dbo,jsx,public", .Options = "-c DateStyle=ISO,MDY -c synchronous_commit=off", .CommandTimeout = 0,
             .IncludeErrorDetail = True, .ApplicationName = "SqlServerStandIn", .Pooling = False}
         Dim c As New NpgsqlConnection(cs.ToString())
         Try
@@ -141,9 +141,8 @@ Public Class Session
         Try
             c = Connect(pgName)
         Catch ex As PostgresException When ex.SqlState = "3D000"
-            Using m = Connect("postgres"), q As New NpgsqlCommand("select datname from pg_database where lower(datname) = lower(@d)", m)
-                q.Parameters.AddWithValue("d", pgName)
-                pgName = TryCast(q.ExecuteScalar(), String)
+            Using m = Connect("postgres")
+                pgName = RealDb(m, pgName)
             End Using
             If pgName Is Nothing Then Throw New TdsError(4060, $"Cannot open database ""{name}"" requested by the login. The login failed.", 11)
             c = Connect(pgName)
@@ -152,6 +151,14 @@ Public Class Session
         pg = c
         db = If(pgName = "postgres", "master", pgName)
     End Sub
+
+    ''' <summary>A database's name as PostgreSQL spells it, found without regard to case.</summary>
+    Private Shared Function RealDb(c As NpgsqlConnection, name As String) As String
+        Using q As New NpgsqlCommand("select datname from pg_database where lower(datname) = lower(@d)", c)
+            q.Parameters.AddWithValue("d", name)
+            Return TryCast(q.ExecuteScalar(), String)
+        End Using
+    End Function
 
     Private Sub ResetSession()
         noCount = False
@@ -174,7 +181,7 @@ Public Class Session
         If pe IsNot Nothing Then
             msg = pe.MessageText & If(pe.Detail Is Nothing, "", " " & pe.Detail)
             Dim map = {"23505", "2627", "23503", "547", "23502", "515", "42P01", "208", "42703", "207", "42601", "102",
-                       "42P07", "2714", "42P04", "1801", "22P02", "245", "22007", "241", "22008", "242", "22003", "8115",
+                       "42P07", "2714", "42P04", "1801", "3D000", "3701", "22P02", "245", "22007", "241", "22008", "242", "22003", "8115",
                        "22001", "8152", "57014", "3617", "42883", "195"}
             Dim k = Array.IndexOf(map, pe.SqlState)
             If k >= 0 AndAlso k Mod 2 = 0 Then num = CInt(map(k + 1))
@@ -281,7 +288,8 @@ Public Class Session
                                     $"delete from jsx.params where lower(sch) = lower({Lit(If(sch, "dbo"))}) and lower(proc) = lower({Lit(nm)})", True)
                         Next
                     ElseIf st.W(1) = "database" Then
-                        Execute($"drop database ""{s(2).T.Replace("""", """""")}"" with (force)", True)
+                        Dim real = If(RealDb(pg, s(2).T), s(2).T)
+                        Execute($"drop database ""{real.Replace("""", """""")}"" with (force)", True)
                     Else
                         Execute(Emit(s, 0, n, Nothing, True), True)
                     End If
