@@ -14,10 +14,12 @@ Public NotInheritable Class ModalDialogs
         AddHandler tmr.Tick,
             Sub()
                 For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                    If Not frm.Visible Then
-                        answered.Remove(frm)
-                    ElseIf frm.Modal AndAlso answered.Add(frm) Then
-                        answer(frm)
+                    If frm.Visible AndAlso frm.Modal AndAlso answered.Add(frm) Then
+                        Dim shown As Form = frm
+                        AddHandler shown.VisibleChanged, Sub() If Not shown.Visible Then answered.Remove(shown)
+                        ' Answered from the message loop, so that a dialog the answer opens is
+                        ' answered too.
+                        shown.BeginInvoke(answer, shown)
                     End If
                 Next
             End Sub

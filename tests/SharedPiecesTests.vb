@@ -1,3 +1,7 @@
+Imports System.Drawing
+Imports System.Drawing.Printing
+Imports System.IO
+
 Public Class SharedPiecesTests
     <Fact>
     Public Sub TFErrorShowsTheMessageInOneReusableBox()
@@ -11,5 +15,106 @@ Public Class SharedPiecesTests
         Assert.Equal(2, shown.Count)
         Assert.Contains("Message : boom", shown(0))
         Assert.Contains("Function Information.", shown(1))
+    End Sub
+
+    <Fact>
+    Public Sub MessageBoxAnswersByButtonAndByClosing()
+        Dim box As New JSMessageBox
+        Dim hasClose As Boolean
+        ModalDialogs.Run(
+            Sub()
+                Assert.Equal(JSMessageBox.JSMBReturns.jsmbCancel, box.ShowDialog("Build?", "Q", JSMessageBox.JSMBButtonCombos.YesNoCancel, JSMessageBox.JSMBIcons.Question))
+                Assert.Equal(JSMessageBox.JSMBReturns.jsmbNo, box.ShowDialog("Sure?", "Q", JSMessageBox.JSMBButtonCombos.YesNo, JSMessageBox.JSMBIcons.None))
+                Assert.Equal(JSMessageBox.JSMBReturns.jsmbOk, box.ShowDialog("Go?", "Q", JSMessageBox.JSMBButtonCombos.OkCancel, JSMessageBox.JSMBIcons.None))
+            End Sub,
+            Sub(frm)
+                Select Case ModalDialogs.MessageText(frm)
+                    Case "Build?" : frm.Close()
+                    Case "Sure?" : hasClose = frm.ControlBox : ModalDialogs.Click(frm, "No")
+                    Case "Go?" : ModalDialogs.Click(frm, "Ok")
+                End Select
+            End Sub)
+        Assert.False(hasClose)
+    End Sub
+
+    ''' <summary>JSMasterWindow colours the dialog before its Load handler, and the query editor
+    ''' hands back its text only when saved.</summary>
+    <Fact>
+    Public Sub BooleanFieldTakesItsQueryFromTheSqlEditor()
+        Dim fld As New JSField_Boolean("Active", New JSDatabase(), Nothing)
+        Dim okColour As Color
+        Dim saves As New Queue(Of Boolean)({False, True})
+        ModalDialogs.Run(
+            Sub() Call New frmDefineFieldBoolean(fld, New JSDatabase()).ShowDialog(),
+            Sub(frm)
+                If TypeOf frm Is frmSpecifySQL Then
+                    CType(frm, frmSpecifySQL).txtSQL.Text = "Select 1"
+                    ModalDialogs.Click(frm, If(saves.Dequeue(), "Save", "Cancel"))
+                    Return
+                End If
+                Dim dlg = CType(frm, frmDefineFieldBoolean)
+                okColour = dlg.btnOk.BackColor
+                dlg.radFromSQL.PerformClick()
+                dlg.btnSpecifySQL.PerformClick()
+                Assert.Equal("", dlg.txtSQL.Text)
+                dlg.btnSpecifySQL.PerformClick()
+                dlg.btnOk.PerformClick()
+            End Sub)
+        Assert.Equal(Color.SlateGray, okColour)
+        Assert.Equal(JSField.enumFillTypes.ftFromSQL, fld.GenType)
+        Assert.Equal("Select 1", fld.SQLGenQuery)
+    End Sub
+
+    <Fact>
+    Public Sub ProfileLinesSetTheLoadStatus()
+        Dim db As New JSDatabase()
+        Dim fld As New JSField_Float("Amount", 10, 2, db, Nothing)
+        Dim prm As New JSParameter_Float("@Amount", 10, 2, db)
+        Dim strLine As String
+        Using w As New StreamWriter(New MemoryStream())
+            fld.Write(w) : w.Flush()
+            w.BaseStream.Position = 0
+            strLine = New StreamReader(w.BaseStream).ReadLine()
+        End Using
+        fld.Read(strLine)
+        Assert.Equal(2, fld.LoadStatus)
+        fld.Read(strLine.Replace("DataType=Float", "DataType=Integer"))
+        Assert.Equal(3, fld.LoadStatus)
+        Assert.EndsWith("Profile defines field as Integer", fld.LoadStatusDetails)
+        prm.Read("RecordType=Parameter&ParameterName=@Amount&DataType=String")
+        Assert.Equal(3, prm.LoadStatus)
+        Dim unsupported As New JSField_Unsupported("Shape", db, Nothing)
+        unsupported.Read("RecordType=Field&FieldName=Shape&DataType=Unsupported")
+        Assert.NotEqual(2, unsupported.LoadStatus)
+    End Sub
+
+    <Fact>
+    Public Sub BinaryTreeListsDistinctValuesInOrder()
+        Dim tree As New TFBinaryTree()
+        For Each s In {"pear", "apple", "fig", "apple"}
+            tree.AddNode(s)
+        Next
+        Assert.Equal({"apple", "fig", "pear"}, tree.SortedList())
+    End Sub
+
+    <Fact>
+    Public Sub PrintableRTBPrintsEveryCharacterOncePageByPage()
+        Dim rtb As New PrintableRTB()
+        rtb.Text = String.Join(vbLf, Enumerable.Range(1, 200).Select(Function(i) "Line " & i))
+        Dim bmp As New Bitmap(850, 1100)
+        Dim pages As Integer
+        Dim nextChar As Integer = 0
+        Using g = Graphics.FromImage(bmp)
+            Do
+                Dim e As New PrintPageEventArgs(g, New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), Nothing)
+                Dim after = rtb.FormatRange(False, e, nextChar, rtb.TextLength)
+                Assert.True(after > nextChar)
+                nextChar = after
+                pages += 1
+            Loop While nextChar < rtb.TextLength
+        End Using
+        rtb.FormatRangeDone()
+        Assert.Equal(rtb.TextLength, nextChar)
+        Assert.InRange(pages, 2, 50)
     End Sub
 End Class
