@@ -419,7 +419,6 @@ Public Class frmCreateSupportWiz
             lstPopulationSteps.SetItemChecked(9, True)
             System.Windows.Forms.Application.DoEvents()
 
-            JSSupportDB.RetryOpen()
             JSUtilities.NotBusy(Me)
             btnNext.Enabled = True
 

@@ -15,7 +15,7 @@ Public NotInheritable Class SqlStandIn
 
     Public Shared Sub EnsureRunning()
         If Listening() Then Exit Sub
-        Dim dir As New IO.DirectoryInfo(IO.Path.GetDirectoryName(GetType(SqlStandIn).Assembly.Location))
+        Dim dir As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         Do Until dir Is Nothing OrElse IO.File.Exists(IO.Path.Combine(dir.FullName, "stubs", "SqlServer", "start.sh"))
             dir = dir.Parent
         Loop

@@ -10,14 +10,13 @@ Public Class SupportDatabaseTests
         If s_colWizardMessages IsNot Nothing Then Return s_colWizardMessages
         SqlStandIn.EnsureRunning()
         DropDatabase()
-        ' The program reads SupportInit\ and Config.jsconfig beside the running executable, which
-        ' under dotnet test is the SDK's test host: put there the copies built beside the tests.
-        Dim strBuilt As String = IO.Path.GetDirectoryName(GetType(SupportDatabaseTests).Assembly.Location)
+        ' The program reads its art, Config.jsconfig and SupportInit\ beside the running executable,
+        ' which under dotnet test is the SDK's test host: put there the copies built beside the tests.
+        Dim strBuilt As String = AppDomain.CurrentDomain.BaseDirectory
         IO.Directory.CreateDirectory(IO.Path.Combine(Application.StartupPath, "SupportInit"))
-        For Each strFile As String In IO.Directory.GetFiles(IO.Path.Combine(strBuilt, "SupportInit"))
-            IO.File.Copy(strFile, IO.Path.Combine(Application.StartupPath, "SupportInit", IO.Path.GetFileName(strFile)), True)
+        For Each strFile As String In IO.Directory.GetFiles(strBuilt, "*.jpg").Concat(IO.Directory.GetFiles(strBuilt, "*.jsconfig")).Concat(IO.Directory.GetFiles(IO.Path.Combine(strBuilt, "SupportInit")))
+            IO.File.Copy(strFile, Application.StartupPath & strFile.Substring(strBuilt.TrimEnd("/"c).Length), True)
         Next
-        IO.File.Copy(IO.Path.Combine(strBuilt, "Config.jsconfig"), IO.Path.Combine(Application.StartupPath, "Config.jsconfig"), True)
         JSSettings.ReadGlobalSettings()
         s_colWizardMessages = New List(Of String)
         ModalDialogs.Run(
@@ -49,9 +48,11 @@ Public Class SupportDatabaseTests
     Private Shared Sub DropDatabase()
         Using cn As New Data.SqlClient.SqlConnection(SqlStandIn.ConnStr("master"))
             cn.Open()
-            Dim cmd As New Data.SqlClient.SqlCommand("If DB_ID(@Name) Is Not Null Drop Database " & DBName, cn)
-            cmd.Parameters.AddWithValue("@Name", DBName)
-            cmd.ExecuteNonQuery()
+            Try
+                Call New Data.SqlClient.SqlCommand("Drop Database " & DBName, cn).ExecuteNonQuery()
+            Catch ex As Data.SqlClient.SqlException
+                ' Not there yet.
+            End Try
         End Using
     End Sub
 
@@ -79,9 +80,9 @@ Public Class SupportDatabaseTests
     Public Sub FormatCodesDrawTheirValuesFromTheSupportDatabase()
         RunWizard()
         JSSettings.NameGenStyle = 1
-        Dim strValue As String = New StringSystemTypes(Nothing).ExpandFormatString("%FF %LN|%RD %SA|%CY, %SC %ZP|%EM", Nothing)
+        Dim strValue As String = New StringSystemTypes(Nothing).ExpandFormatString("%FF %LN|%RD %SA|%CY, %SC %ZP|%EM|%FN", Nothing)
         Dim strParts() As String = strValue.Split("|"c)
-        Assert.Equal(4, strParts.Length)
+        Assert.Equal(5, strParts.Length)
         Assert.Contains(strParts(0).Split(" "c)(0), Column("Select Name From FirstNames Where Gender = 'F'"))
         Assert.Contains(strParts(0).Split(" "c)(1), Column("Select Name From LastNames"))
         Assert.Contains(strParts(1).Split(" "c)(1), Column("Select Abbrv From RoadTypes"))
@@ -89,5 +90,6 @@ Public Class SupportDatabaseTests
         Assert.Contains(strParts(2).Split(" "c).Last, Column("Select Code From ZipCodes"))
         Assert.Matches("^[a-z]+\.[a-z]+@", strParts(3))
         Assert.Contains(strParts(3).Split("@"c)(1), Column("Select Name From Domains"))
+        Assert.Contains(strParts(4), Column("Select Name From FirstNames"))
     End Sub
 End Class
