@@ -10,14 +10,7 @@ Public Class SupportDatabaseTests
         If s_colWizardMessages IsNot Nothing Then Return s_colWizardMessages
         SqlStandIn.EnsureRunning()
         DropDatabase()
-        ' The program reads its art, Config.jsconfig and SupportInit\ beside the running executable,
-        ' which under dotnet test is the SDK's test host: put there the copies built beside the tests.
-        Dim strBuilt As String = AppDomain.CurrentDomain.BaseDirectory
-        IO.Directory.CreateDirectory(IO.Path.Combine(Application.StartupPath, "SupportInit"))
-        For Each strFile As String In IO.Directory.GetFiles(strBuilt, "*.jpg").Concat(IO.Directory.GetFiles(strBuilt, "*.jsconfig")).Concat(IO.Directory.GetFiles(IO.Path.Combine(strBuilt, "SupportInit")))
-            IO.File.Copy(strFile, Application.StartupPath & strFile.Substring(strBuilt.TrimEnd("/"c).Length), True)
-        Next
-        JSSettings.ReadGlobalSettings()
+        ProgramFolder.Prepare()
         s_colWizardMessages = New List(Of String)
         ModalDialogs.Run(
             Sub()

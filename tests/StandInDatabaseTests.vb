@@ -1,0 +1,99 @@
+Imports System.Data.SqlClient
+
+''' <summary>A database made through SqlClient on the SQL Server stand-in, read and filled by the
+''' program's own classes.</summary>
+Public Class StandInDatabaseTests
+    Private Const DBName As String = "JumpStartStandInTest"
+    Private Shared s_bolMade As Boolean
+
+    Private Shared Sub MakeDatabase()
+        If s_bolMade Then Exit Sub
+        SqlStandIn.EnsureRunning()
+        ProgramFolder.Prepare()
+        Using cn As New SqlConnection(SqlStandIn.ConnStr("master"))
+            cn.Open()
+            Try
+                Call New SqlCommand("Drop Database " & DBName, cn).ExecuteNonQuery()
+            Catch ex As SqlException
+                ' Not there yet.
+            End Try
+            Call New SqlCommand("Create Database [" & DBName & "]", cn).ExecuteNonQuery()
+        End Using
+        Using cn As New SqlConnection(SqlStandIn.ConnStr(DBName))
+            cn.Open()
+            For Each strSQL As String In {
+                "Create Table dbo.Customer (Id int Identity(1,1) Primary Key, Name varchar(40) Not Null, Email nvarchar(60) Null Unique)",
+                "Create Table dbo.Orders (OrderId int Identity(1,1) Primary Key, CustomerId int Not Null References dbo.Customer(Id), " &
+                    "OrderDate datetime Not Null Default (getdate()), Amount decimal(10,2) Null, Active bit Not Null Default ((1)), Note text Null)",
+                "exec sp_addextendedproperty 'MS_Description', 'When the order was placed', 'user', 'dbo', 'table', 'Orders', 'column', 'OrderDate'",
+                "Create Procedure dbo.AddCustomer @Name varchar(40), @Email nvarchar(60) = null As Insert Into dbo.Customer(Name, Email) Values (@Name, @Email)"}
+                Call New SqlCommand(strSQL, cn).ExecuteNonQuery()
+            Next
+        End Using
+        s_bolMade = True
+    End Sub
+
+    Private Shared Function Scalar(ByVal strSQL As String) As Object
+        Using cn As New SqlConnection(SqlStandIn.ConnStr(DBName))
+            cn.Open()
+            Return New SqlCommand(strSQL, cn).ExecuteScalar()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub OpenReadsTablesFieldsKeysAndProcedures()
+        MakeDatabase()
+        Dim db As New JSDatabase()
+        db.Open(SqlStandIn.ConnStr(DBName))
+        Assert.True(db.IsOpen)
+        Assert.Equal(DBName, db.DBName)
+        Assert.Equal({"dbo.Customer", "dbo.Orders"}, db.GetTableGenOrder())
+        Dim customer As JSTable = db.Tables.ItemByName("dbo.Customer")
+        Dim orders As JSTable = db.Tables.ItemByName("dbo.Orders")
+        Assert.True(customer.Fields.ItemByName("Id").Identity)
+        Assert.IsType(Of JSField_String)(customer.Fields.ItemByName("Name"))
+        Assert.True(customer.Fields.ItemByName("Email").PartOfKey)
+        Assert.IsType(Of JSField_Integer)(orders.Fields.ItemByName("CustomerId"))
+        Assert.Equal("dbo.Customer", orders.Fields.ItemByName("CustomerId").ForeignKeyTable)
+        Assert.Equal("Id", orders.Fields.ItemByName("CustomerId").ForeignKeyField)
+        Assert.IsType(Of JSField_Date)(orders.Fields.ItemByName("OrderDate"))
+        Assert.Equal("(getdate())", orders.Fields.ItemByName("OrderDate").DefaultValue)
+        Assert.Equal("When the order was placed", orders.Fields.ItemByName("OrderDate").Description)
+        Assert.IsType(Of JSField_Float)(orders.Fields.ItemByName("Amount"))
+        Assert.IsType(Of JSField_Boolean)(orders.Fields.ItemByName("Active"))
+        Assert.IsType(Of JSField_String)(orders.Fields.ItemByName("Note"))
+        Dim proc As JSStoredProcedure = db.Procedures.ItemByName("dbo.AddCustomer")
+        Assert.IsType(Of JSParameter_String)(proc.Parameters.ItemByName("@Name"))
+        Assert.Equal(40, CType(proc.Parameters.ItemByName("@Name"), JSParameter_String).MaxLength)
+    End Sub
+
+    <Fact>
+    Public Sub GenerateInsertsRowsAndCallsTheProcedure()
+        MakeDatabase()
+        Dim db As New JSDatabase()
+        db.Open(SqlStandIn.ConnStr(DBName))
+        Dim lngBefore As Long = CLng(Scalar("Select Count(*) From dbo.Customer"))
+        Dim customer As JSTable = db.Tables.ItemByName("dbo.Customer")
+        customer.Gen = True : customer.MinRecCount = "4" : customer.MaxRecCount = "4"
+        CType(customer.Fields.ItemByName("Name"), JSField_String).SetGenerationInfo(JSField.enumFillTypes.ftPureRandom, 3, 10)
+        CType(customer.Fields.ItemByName("Email"), JSField_String).SetGenerationInfo(JSField.enumFillTypes.ftPureRandom, 12, 20)
+        Dim orders As JSTable = db.Tables.ItemByName("dbo.Orders")
+        orders.Gen = True : orders.MinRecCount = "3" : orders.MaxRecCount = "3"
+        CType(orders.Fields.ItemByName("Amount"), JSField_Float).SetGenerationInfo(JSField.enumFillTypes.ftPureRandom, 1.5, 99.5)
+        CType(orders.Fields.ItemByName("CustomerId"), JSField_Integer).SetGenerationInfo(JSField.enumFillTypes.ftFieldSelect, "dbo.Customer.Id")
+        Dim proc As JSStoredProcedure = db.Procedures.ItemByName("dbo.AddCustomer")
+        proc.Gen = True : proc.MinRunCount = "2" : proc.MaxRunCount = "2"
+        CType(proc.Parameters.ItemByName("@Name"), JSParameter_String).SetGenerationInfo(JSParameter.enumFillTypes.ftPureRandom, 3, 10)
+        Dim colMessages As New List(Of String)
+        ModalDialogs.Run(
+            Sub() db.Generate(),
+            Sub(frm)
+                colMessages.Add(ModalDialogs.MessageText(frm))
+                ModalDialogs.Click(frm, If(frm.Text = "Support Database Missing", "No", "Ok"))
+            End Sub)
+        Assert.False(db.AbortGen, String.Join(vbLf, colMessages))
+        Assert.Equal(lngBefore + 6, CLng(Scalar("Select Count(*) From dbo.Customer")))
+        Assert.Equal(3, CInt(Scalar("Select Count(*) From dbo.Orders o Join dbo.Customer c On c.Id = o.CustomerId Where o.OrderDate > '2000-01-01'")))
+        Assert.Contains(colMessages, Function(s) s.StartsWith("The evaluation version"))
+    End Sub
+End Class
