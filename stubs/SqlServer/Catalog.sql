@@ -27,6 +27,8 @@ DROP VIEW IF EXISTS jsx.is_tables, jsx.is_columns, jsx.is_key_column_usage, jsx.
 DROP OPERATOR IF EXISTS jsx.+ (text, text);
 DROP OPERATOR IF EXISTS jsx.= (boolean, integer);
 DROP OPERATOR IF EXISTS jsx.<> (boolean, integer);
+DROP OPERATOR IF EXISTS jsx.+ (timestamp, float8);
+DROP OPERATOR IF EXISTS jsx.- (timestamp, float8);
 
 CREATE OPERATOR jsx.+ (leftarg = text, rightarg = text, function = textcat);
 CREATE OR REPLACE FUNCTION jsx.booleq(boolean, integer) RETURNS boolean LANGUAGE sql IMMUTABLE AS 'SELECT $1 = ($2 <> 0)';
@@ -37,6 +39,37 @@ CREATE OR REPLACE FUNCTION jsx.getdate() RETURNS timestamp LANGUAGE sql STABLE A
 CREATE OR REPLACE FUNCTION jsx.newid() RETURNS uuid LANGUAGE sql VOLATILE AS 'SELECT gen_random_uuid()';
 CREATE OR REPLACE FUNCTION jsx.len(text) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT length(rtrim($1))';
 CREATE OR REPLACE FUNCTION jsx.charindex(text, text) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT strpos($2, $1)';
+CREATE OR REPLACE FUNCTION jsx.getutcdate() RETURNS timestamp LANGUAGE sql STABLE AS $$SELECT (now() AT TIME ZONE 'utc')::timestamp(3)$$;
+CREATE OR REPLACE FUNCTION jsx.round(float8, int) RETURNS float8 LANGUAGE sql IMMUTABLE AS 'SELECT round($1::numeric, $2)::float8';
+CREATE OR REPLACE FUNCTION jsx.checksum(anyelement) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT hashtext($1::text)';
+CREATE OR REPLACE FUNCTION jsx.replicate(text, int) RETURNS text LANGUAGE sql IMMUTABLE AS 'SELECT repeat($1, $2)';
+CREATE OR REPLACE FUNCTION jsx.year(timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT extract(year FROM $1)::int';
+CREATE OR REPLACE FUNCTION jsx.month(timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT extract(month FROM $1)::int';
+CREATE OR REPLACE FUNCTION jsx.day(timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS 'SELECT extract(day FROM $1)::int';
+-- DATEADD, DATEDIFF, DATEPART: the date part arrives as text ('day', 'dd', ...).
+CREATE OR REPLACE FUNCTION jsx.dpart(text) RETURNS text LANGUAGE sql IMMUTABLE AS $$
+SELECT CASE WHEN p IN ('year', 'yy', 'yyyy') THEN 'year' WHEN p IN ('quarter', 'qq', 'q') THEN 'quarter'
+  WHEN p IN ('month', 'mm', 'm') THEN 'month' WHEN p IN ('week', 'wk', 'ww') THEN 'week' WHEN p IN ('weekday', 'dw') THEN 'dow'
+  WHEN p IN ('dayofyear', 'dy', 'y') THEN 'doy' WHEN p IN ('hour', 'hh') THEN 'hour' WHEN p IN ('minute', 'mi', 'n') THEN 'minute'
+  WHEN p IN ('second', 'ss', 's') THEN 'second' WHEN p IN ('millisecond', 'ms') THEN 'milliseconds' ELSE 'day' END
+FROM (SELECT lower($1) AS p) x $$;
+CREATE OR REPLACE FUNCTION jsx.dateadd(p text, n float8, d timestamp) RETURNS timestamp LANGUAGE sql IMMUTABLE AS $$
+SELECT d + n * CASE jsx.dpart(p) WHEN 'quarter' THEN interval '3 month' WHEN 'dow' THEN interval '1 day' WHEN 'doy' THEN interval '1 day'
+  ELSE ('1 ' || jsx.dpart(p))::interval END $$;
+CREATE OR REPLACE FUNCTION jsx.datediff(p text, a timestamp, b timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS $$
+SELECT CASE u WHEN 'year' THEN extract(year FROM b) - extract(year FROM a)
+  WHEN 'quarter' THEN (extract(year FROM b) - extract(year FROM a)) * 4 + extract(quarter FROM b) - extract(quarter FROM a)
+  WHEN 'month' THEN (extract(year FROM b) - extract(year FROM a)) * 12 + extract(month FROM b) - extract(month FROM a)
+  WHEN 'week' THEN (date_trunc('week', b + interval '1 day')::date - date_trunc('week', a + interval '1 day')::date) / 7
+  WHEN 'hour' THEN extract(epoch FROM date_trunc('hour', b) - date_trunc('hour', a)) / 3600
+  WHEN 'minute' THEN extract(epoch FROM date_trunc('minute', b) - date_trunc('minute', a)) / 60
+  WHEN 'second' THEN extract(epoch FROM date_trunc('second', b) - date_trunc('second', a))
+  WHEN 'milliseconds' THEN extract(epoch FROM b - a) * 1000 ELSE b::date - a::date END::int
+FROM (SELECT jsx.dpart(p) AS u) x $$;
+CREATE OR REPLACE FUNCTION jsx.datepart(p text, d timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS $$
+SELECT (date_part(jsx.dpart(p), d) + CASE jsx.dpart(p) WHEN 'dow' THEN 1 ELSE 0 END)::int $$;
+CREATE OR REPLACE FUNCTION jsx.tsaddint(timestamp, float8) RETURNS timestamp LANGUAGE sql IMMUTABLE AS 'SELECT $1 + $2 * interval ''1 day''';
+CREATE OR REPLACE FUNCTION jsx.tssubint(timestamp, float8) RETURNS timestamp LANGUAGE sql IMMUTABLE AS 'SELECT $1 - $2 * interval ''1 day''';
 CREATE OR REPLACE FUNCTION jsx.rand() RETURNS float8 LANGUAGE sql VOLATILE AS 'SELECT random()';
 
 -- Every table and view of the user's schemas, with the name it was created with.
@@ -186,4 +219,7 @@ BEGIN
     IF m IS NOT NULL THEN PERFORM setval(r.s, m); END IF;
   END LOOP;
 END $$;
-COMMENT ON SCHEMA jsx IS 'jsx 3';
+-- date + n adds n days, as in T-SQL
+CREATE OPERATOR jsx.+ (leftarg = timestamp, rightarg = float8, function = jsx.tsaddint);
+CREATE OPERATOR jsx.- (leftarg = timestamp, rightarg = float8, function = jsx.tssubint);
+COMMENT ON SCHEMA jsx IS 'jsx 4';

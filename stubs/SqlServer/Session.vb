@@ -63,6 +63,12 @@ Public Class Session
                     Select Case msg.Type
                         Case 1 : RunBatch(r.Str((msg.Data.Length - r.Pos) \ 2), New Dictionary(Of String, PVar), False)
                         Case 3 : Rpc(r)
+                        Case 14 ' transaction manager: begin, commit, rollback
+                            Dim kind = r.U16(), tx = BitConverter.GetBytes(1L)
+                            If kind <> 5 AndAlso kind <> 7 AndAlso kind <> 8 Then Throw New TdsError(50000, "Only BEGIN, COMMIT and ROLLBACK transaction requests are supported by the stand-in.")
+                            Execute({"begin", "", "commit", "rollback"}(kind - 5))
+                            If kind = 5 Then w.EnvBytes(8, tx) Else w.EnvBytes(kind + 2, {}, tx)
+                            DoneOk(False)
                         Case Else : Throw New TdsError(50000, $"TDS message type {msg.Type} is not supported by the SQL Server stand-in.")
                     End Select
                 Catch ex As Exception

@@ -157,7 +157,7 @@ Public Module Sql
     End Function
 
     ''' <summary>Reads a T-SQL type at s(i), moving i past it.</summary>
-    Public Function MapType(s As List(Of Tok), ByRef i As Integer) As SqlType
+    Public Function MapType(s As List(Of Tok), ByRef i As Integer, Optional inCast As Boolean = False) As SqlType
         Dim name = s(i).L
         i += 1
         While i + 1 < s.Count AndAlso s(i).T = "." : name = s(i + 1).L : i += 2 : End While
@@ -169,6 +169,7 @@ Public Module Sql
             Next
             i = e + 1
         End If
+        If inCast AndAlso args.Count = 0 AndAlso {"varchar", "nvarchar", "char", "nchar"}.Contains(name) Then args.Add("30")
         If name = "double" AndAlso i < s.Count AndAlso s(i).L = "precision" Then i += 1 : name = "float"
         Dim t As New SqlType With {.Ss = name, .Pg = name}
         If args.Count > 0 Then t.A1 = If(args(0) = "max", -1, CInt(args(0)))
@@ -225,12 +226,14 @@ Public Module Sql
                     ElseIf lw = "isnull" AndAlso nx.T = "(" Then
                         o = "coalesce"
                     ElseIf lw = "convert" AndAlso nx.T = "(" Then
-                        Dim e = Close(s, i + 1), j = i + 2, ty = MapType(s, j)
+                        Dim e = Close(s, i + 1), j = i + 2, ty = MapType(s, j, True)
                         Dim args = Parts(s, j + 1, e)
                         sb.Append(" cast(" & Emit(s, args(0).Item1, args(0).Item2, names) & " as " & ty.Pg & ")")
                         i = e + 1 : Continue While
                     ElseIf frames.Count > 0 AndAlso frames.Peek() = "cast" AndAlso prev = "as" Then
-                        sb.Append(" " & MapType(s, i).Pg) : Continue While
+                        sb.Append(" " & MapType(s, i, True).Pg) : Continue While
+                    ElseIf frames.Count > 0 AndAlso {"dateadd", "datediff", "datepart"}.Contains(frames.Peek()) AndAlso prev = "(" Then
+                        o = Lit(lw)
                     ElseIf lw = "default" AndAlso frames.Count > 0 AndAlso frames.Peek().StartsWith("fn_") Then
                         o = "null"
                     ElseIf PgReserved.Contains(lw) AndAlso nx.T <> "(" Then

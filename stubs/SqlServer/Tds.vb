@@ -112,9 +112,10 @@ Public Class TdsWriter
                         B(type) : BVarchar(newV) : BVarchar(oldV)
                     End Sub)
     End Sub
-    Public Sub EnvBytes(type As Integer, newV As Byte())
+    Public Sub EnvBytes(type As Integer, newV As Byte(), Optional oldV As Byte() = Nothing)
+        oldV = If(oldV, {})
         Sized(&HE3, Sub()
-                        B(type) : B(newV.Length) : Raw(newV) : B(0)
+                        B(type) : B(newV.Length) : Raw(newV) : B(oldV.Length) : Raw(oldV)
                     End Sub)
     End Sub
     Public Sub LoginAck()
