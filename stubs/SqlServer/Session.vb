@@ -560,7 +560,7 @@ Public Class Session
         If s(i).K = "v"c AndAlso s(i + 1).T = "=" Then i += 2
         Dim a0 = i, pgn As String = Nothing
         NameAt(s, i, pgn)
-        Dim full = st.Src.Substring(s(a0).Pos, s(i - 1).Pos + If(s(i - 1).K = "q"c, s(i - 1).T.Length + 2, s(i - 1).T.Length) - s(a0).Pos)
+        Dim full = st.Src.Substring(s(a0).Pos, s(i - 1).E - s(a0).Pos)
         Dim args As New List(Of ProcArg)
         For Each p In Parts(s, i, s.Count)
             Dim a = p.Item1, b = p.Item2, arg As New ProcArg

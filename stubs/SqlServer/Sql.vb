@@ -6,7 +6,7 @@ Imports System.Text
 
 ''' <summary>A token: w word, q [quoted] name, s string, n number, v @variable, p punctuation.</summary>
 Public Class Tok
-    Public K As Char, T As String, Pos As Integer, NL As Boolean
+    Public K As Char, T As String, Pos As Integer, E As Integer, NL As Boolean ' E: where it ends in the source
     Public ReadOnly Property L As String
         Get
             Return If(K = "s"c, T, T.ToLowerInvariant())
@@ -88,6 +88,7 @@ Public Module Sql
                 i += If({"<>", "<=", ">=", "!=", "::", "||", "!<", "!>"}.Contains(two), 2, 1)
                 tk.K = "p"c : tk.T = src.Substring(st, i - st)
             End If
+            tk.E = i
             r.Add(tk)
         End While
         Return r
@@ -236,7 +237,9 @@ Public Module Sql
                         o = Lit(lw)
                     ElseIf lw = "default" AndAlso frames.Count > 0 AndAlso frames.Peek().StartsWith("fn_") Then
                         o = "null"
-                    ElseIf PgReserved.Contains(lw) AndAlso nx.T <> "(" Then
+                    ElseIf lw = "with" AndAlso nx.T = "(" AndAlso i + 2 < b AndAlso {"nolock", "readuncommitted", "rowlock", "updlock", "holdlock", "tablock", "index"}.Contains(s(i + 2).L) Then
+                        i = Close(s, i + 1) + 1 : Continue While ' table hints
+                    ElseIf (PgReserved.Contains(lw) AndAlso nx.T <> "(") OrElse lw.StartsWith("#") Then
                         o = Quote(lw)
                     ElseIf ddl Then
                         Select Case lw
@@ -353,7 +356,7 @@ Public Module Sql
                 While i < s.Count AndAlso Not (s(i).T = "," OrElse s(i).T = ")" OrElse {"output", "out", "readonly", "as"}.Contains(s(i).L) AndAlso s(i).K = "w"c)
                     i += If(s(i).T = "(", Close(s, i) - i + 1, 1)
                 End While
-                p.Dflt = src.Substring(s(a).Pos, If(i < s.Count, s(i).Pos, src.Length) - s(a).Pos).Trim()
+                p.Dflt = src.Substring(s(a).Pos, s(i - 1).E - s(a).Pos)
             End If
             While i < s.Count AndAlso {"output", "out", "readonly"}.Contains(s(i).L)
                 If s(i).L <> "readonly" Then p.Mode = "INOUT"
