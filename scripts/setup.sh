@@ -1,8 +1,12 @@
 #!/usr/bin/env bash
 # Installs what JumpStart needs on Debian: Mono to run it, Xvfb for its windows without a display.
 set -euo pipefail
-packages=(mono-complete xvfb xauth)
+packages=(mono-complete xvfb xauth cups printer-driver-cups-pdf)
 if ! dpkg -s "${packages[@]}" >/dev/null 2>&1; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${packages[@]}" >/dev/null
 fi
+# Printing: CUPS with its PDF printer as the default, so Print writes a PDF under ~/PDF.
+pgrep -x cupsd >/dev/null || cupsd
+lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd
+lpadmin -d PDF
