@@ -50,8 +50,14 @@ Public Class GenOrderAndSnapshotTests
         Dim datStart As Date = Date.Now.AddSeconds(-1)
         ModalDialogs.Run(Sub() Call New frmGenSnapshot(New JSDatabase).ShowDialog(),
             Sub(f)
-                ModalDialogs.Click(f, "Print")
-                ModalDialogs.Click(f, "Ok")
+                If TypeOf f Is JSMessageBox Then
+                    ModalDialogs.Click(f, "Ok")
+                Else
+                    f.BeginInvoke(New Action(Sub()
+                                                 ModalDialogs.Click(f, "Print")
+                                                 ModalDialogs.Click(f, "Ok")
+                                             End Sub))
+                End If
             End Sub)
         Dim bolFound As Boolean
         For i As Integer = 1 To 60
