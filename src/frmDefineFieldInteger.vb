@@ -82,7 +82,8 @@ Public Class frmDefineFieldInteger
                 Next
             End If
             ' The field and parameter fill types share their values. Checking a button raises
-            ' CheckedChanged, which enables the matching controls.
+            ' CheckedChanged, which enables the matching controls; the call after the Select also
+            ' covers a type with no button, which leaves every control greyed.
             Select Case intGenType
                 Case JumpStart.JSField.enumFillTypes.ftDefault : radDefault.Checked = True
                 Case JumpStart.JSField.enumFillTypes.ftPureRandom : radRandom.Checked = True
