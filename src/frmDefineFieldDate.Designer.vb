@@ -1,0 +1,369 @@
+Partial Class frmDefineFieldDate
+    Inherits JumpStart.JSMasterWindow
+
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents btnOk As System.Windows.Forms.Button
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtField As System.Windows.Forms.TextBox
+    Friend WithEvents ttInteger As System.Windows.Forms.ToolTip
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtFieldType As System.Windows.Forms.TextBox
+    Friend WithEvents grpControls As System.Windows.Forms.GroupBox
+    Friend WithEvents radDefault As System.Windows.Forms.RadioButton
+    Friend WithEvents radFromSQL As System.Windows.Forms.RadioButton
+    Friend WithEvents btnSpecifySQL As System.Windows.Forms.Button
+    Friend WithEvents txtSQL As System.Windows.Forms.TextBox
+    Friend WithEvents radFieldSelect As System.Windows.Forms.RadioButton
+    Friend WithEvents cboFieldSelect As System.Windows.Forms.ComboBox
+    Friend WithEvents radRandom As System.Windows.Forms.RadioButton
+    Friend WithEvents dtpRandomStart As System.Windows.Forms.DateTimePicker
+    Friend WithEvents lblRandomTo As System.Windows.Forms.Label
+    Friend WithEvents dtpRandomEnd As System.Windows.Forms.DateTimePicker
+    Friend WithEvents radIncrementing As System.Windows.Forms.RadioButton
+    Friend WithEvents dtpIncStart As System.Windows.Forms.DateTimePicker
+    Friend WithEvents lblIncBy As System.Windows.Forms.Label
+    Friend WithEvents txtIncBy As System.Windows.Forms.TextBox
+    Friend WithEvents cboIncUnit As System.Windows.Forms.ComboBox
+    Friend WithEvents radWeighted As System.Windows.Forms.RadioButton
+    Friend WithEvents txtWeight As System.Windows.Forms.TextBox
+    Friend WithEvents dtpWeightMin As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtpWeightMax As System.Windows.Forms.DateTimePicker
+    Friend WithEvents btnAddWeight As System.Windows.Forms.Button
+    Friend WithEvents btnDeleteWeight As System.Windows.Forms.Button
+    Friend WithEvents grdWeights As JumpStart.JSGrid
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.btnCancel = New System.Windows.Forms.Button
+        Me.btnOk = New System.Windows.Forms.Button
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.txtField = New System.Windows.Forms.TextBox
+        Me.ttInteger = New System.Windows.Forms.ToolTip(Me.components)
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.txtFieldType = New System.Windows.Forms.TextBox
+        Me.grpControls = New System.Windows.Forms.GroupBox
+        Me.radDefault = New System.Windows.Forms.RadioButton
+        Me.radFromSQL = New System.Windows.Forms.RadioButton
+        Me.btnSpecifySQL = New System.Windows.Forms.Button
+        Me.txtSQL = New System.Windows.Forms.TextBox
+        Me.radFieldSelect = New System.Windows.Forms.RadioButton
+        Me.cboFieldSelect = New System.Windows.Forms.ComboBox
+        Me.radRandom = New System.Windows.Forms.RadioButton
+        Me.dtpRandomStart = New System.Windows.Forms.DateTimePicker
+        Me.lblRandomTo = New System.Windows.Forms.Label
+        Me.dtpRandomEnd = New System.Windows.Forms.DateTimePicker
+        Me.radIncrementing = New System.Windows.Forms.RadioButton
+        Me.dtpIncStart = New System.Windows.Forms.DateTimePicker
+        Me.lblIncBy = New System.Windows.Forms.Label
+        Me.txtIncBy = New System.Windows.Forms.TextBox
+        Me.cboIncUnit = New System.Windows.Forms.ComboBox
+        Me.radWeighted = New System.Windows.Forms.RadioButton
+        Me.txtWeight = New System.Windows.Forms.TextBox
+        Me.dtpWeightMin = New System.Windows.Forms.DateTimePicker
+        Me.dtpWeightMax = New System.Windows.Forms.DateTimePicker
+        Me.btnAddWeight = New System.Windows.Forms.Button
+        Me.btnDeleteWeight = New System.Windows.Forms.Button
+        Me.grdWeights = New JumpStart.JSGrid
+        Me.grpControls.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'btnCancel
+        '
+        Me.btnCancel.Location = New System.Drawing.Point(198, 360)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(104, 21)
+        Me.btnCancel.TabIndex = 16
+        Me.btnCancel.Text = "Cancel"
+        Me.ttInteger.SetToolTip(Me.btnCancel, "Exit screen and do not accept changes")
+        '
+        'btnOk
+        '
+        Me.btnOk.Location = New System.Drawing.Point(86, 360)
+        Me.btnOk.Name = "btnOk"
+        Me.btnOk.Size = New System.Drawing.Size(104, 21)
+        Me.btnOk.TabIndex = 15
+        Me.btnOk.Text = "Ok"
+        Me.ttInteger.SetToolTip(Me.btnOk, "Exit screen and accept changes")
+        '
+        'Label1
+        '
+        Me.Label1.Location = New System.Drawing.Point(4, 4)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(56, 16)
+        Me.Label1.TabIndex = 10
+        Me.Label1.Text = "Field"
+        '
+        'txtField
+        '
+        Me.txtField.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtField.Location = New System.Drawing.Point(4, 24)
+        Me.txtField.Name = "txtField"
+        Me.txtField.ReadOnly = True
+        Me.txtField.Size = New System.Drawing.Size(220, 20)
+        Me.txtField.TabIndex = 11
+        '
+        'Label2
+        '
+        Me.Label2.Location = New System.Drawing.Point(228, 4)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(56, 16)
+        Me.Label2.TabIndex = 12
+        Me.Label2.Text = "Type"
+        '
+        'txtFieldType
+        '
+        Me.txtFieldType.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtFieldType.Location = New System.Drawing.Point(228, 24)
+        Me.txtFieldType.Name = "txtFieldType"
+        Me.txtFieldType.ReadOnly = True
+        Me.txtFieldType.TabIndex = 13
+        '
+        'radDefault
+        '
+        Me.radDefault.Location = New System.Drawing.Point(16, 24)
+        Me.radDefault.Name = "radDefault"
+        Me.radDefault.Size = New System.Drawing.Size(96, 16)
+        Me.radDefault.TabIndex = 0
+        Me.radDefault.Text = "Default"
+        Me.ttInteger.SetToolTip(Me.radDefault, "Allow field to default")
+        '
+        'radFromSQL
+        '
+        Me.radFromSQL.Location = New System.Drawing.Point(16, 48)
+        Me.radFromSQL.Name = "radFromSQL"
+        Me.radFromSQL.Size = New System.Drawing.Size(96, 16)
+        Me.radFromSQL.TabIndex = 1
+        Me.radFromSQL.Text = "From SQL"
+        Me.ttInteger.SetToolTip(Me.radFromSQL, "Take the value from the first column of a query")
+        '
+        'btnSpecifySQL
+        '
+        Me.btnSpecifySQL.Location = New System.Drawing.Point(116, 44)
+        Me.btnSpecifySQL.Name = "btnSpecifySQL"
+        Me.btnSpecifySQL.Size = New System.Drawing.Size(88, 21)
+        Me.btnSpecifySQL.TabIndex = 2
+        Me.btnSpecifySQL.Text = "Specify SQL"
+        Me.ttInteger.SetToolTip(Me.btnSpecifySQL, "Edit the query")
+        '
+        'txtSQL
+        '
+        Me.txtSQL.Location = New System.Drawing.Point(208, 44)
+        Me.txtSQL.Multiline = True
+        Me.txtSQL.Name = "txtSQL"
+        Me.txtSQL.Size = New System.Drawing.Size(44, 20)
+        Me.txtSQL.TabIndex = 35
+        Me.txtSQL.Visible = False
+        '
+        'radFieldSelect
+        '
+        Me.radFieldSelect.Location = New System.Drawing.Point(16, 72)
+        Me.radFieldSelect.Name = "radFieldSelect"
+        Me.radFieldSelect.Size = New System.Drawing.Size(96, 16)
+        Me.radFieldSelect.TabIndex = 3
+        Me.radFieldSelect.Text = "Field Select"
+        Me.ttInteger.SetToolTip(Me.radFieldSelect, "Pick values at random from another field")
+        '
+        'cboFieldSelect
+        '
+        Me.cboFieldSelect.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboFieldSelect.Location = New System.Drawing.Point(116, 68)
+        Me.cboFieldSelect.Name = "cboFieldSelect"
+        Me.cboFieldSelect.Size = New System.Drawing.Size(248, 21)
+        Me.cboFieldSelect.TabIndex = 4
+        '
+        'radRandom
+        '
+        Me.radRandom.Location = New System.Drawing.Point(16, 96)
+        Me.radRandom.Name = "radRandom"
+        Me.radRandom.Size = New System.Drawing.Size(96, 16)
+        Me.radRandom.TabIndex = 5
+        Me.radRandom.Text = "Pure Random"
+        Me.ttInteger.SetToolTip(Me.radRandom, "Random dates between a start and an end")
+        '
+        'dtpRandomStart
+        '
+        Me.dtpRandomStart.Format = System.Windows.Forms.DateTimePickerFormat.Short
+        Me.dtpRandomStart.Location = New System.Drawing.Point(116, 92)
+        Me.dtpRandomStart.Name = "dtpRandomStart"
+        Me.dtpRandomStart.Size = New System.Drawing.Size(100, 20)
+        Me.dtpRandomStart.TabIndex = 6
+        '
+        'lblRandomTo
+        '
+        Me.lblRandomTo.Location = New System.Drawing.Point(224, 96)
+        Me.lblRandomTo.Name = "lblRandomTo"
+        Me.lblRandomTo.Size = New System.Drawing.Size(20, 16)
+        Me.lblRandomTo.Text = "to"
+        '
+        'dtpRandomEnd
+        '
+        Me.dtpRandomEnd.Format = System.Windows.Forms.DateTimePickerFormat.Short
+        Me.dtpRandomEnd.Location = New System.Drawing.Point(248, 92)
+        Me.dtpRandomEnd.Name = "dtpRandomEnd"
+        Me.dtpRandomEnd.Size = New System.Drawing.Size(100, 20)
+        Me.dtpRandomEnd.TabIndex = 7
+        '
+        'radIncrementing
+        '
+        Me.radIncrementing.Location = New System.Drawing.Point(16, 120)
+        Me.radIncrementing.Name = "radIncrementing"
+        Me.radIncrementing.Size = New System.Drawing.Size(96, 16)
+        Me.radIncrementing.TabIndex = 8
+        Me.radIncrementing.Text = "Incrementing"
+        Me.ttInteger.SetToolTip(Me.radIncrementing, "Dates from a start date, stepping by a number of units")
+        '
+        'dtpIncStart
+        '
+        Me.dtpIncStart.Format = System.Windows.Forms.DateTimePickerFormat.Short
+        Me.dtpIncStart.Location = New System.Drawing.Point(116, 116)
+        Me.dtpIncStart.Name = "dtpIncStart"
+        Me.dtpIncStart.Size = New System.Drawing.Size(100, 20)
+        Me.dtpIncStart.TabIndex = 9
+        '
+        'lblIncBy
+        '
+        Me.lblIncBy.Location = New System.Drawing.Point(224, 120)
+        Me.lblIncBy.Name = "lblIncBy"
+        Me.lblIncBy.Size = New System.Drawing.Size(20, 16)
+        Me.lblIncBy.Text = "by"
+        '
+        'txtIncBy
+        '
+        Me.txtIncBy.Location = New System.Drawing.Point(248, 116)
+        Me.txtIncBy.Name = "txtIncBy"
+        Me.txtIncBy.Size = New System.Drawing.Size(36, 20)
+        Me.txtIncBy.TabIndex = 10
+        '
+        'cboIncUnit
+        '
+        Me.cboIncUnit.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboIncUnit.Items.AddRange(New Object() {"Seconds", "Minutes", "Hours", "Days", "Weeks", "Months", "Years"})
+        Me.cboIncUnit.Location = New System.Drawing.Point(288, 116)
+        Me.cboIncUnit.Name = "cboIncUnit"
+        Me.cboIncUnit.Size = New System.Drawing.Size(72, 21)
+        Me.cboIncUnit.TabIndex = 11
+        '
+        'radWeighted
+        '
+        Me.radWeighted.Location = New System.Drawing.Point(16, 144)
+        Me.radWeighted.Name = "radWeighted"
+        Me.radWeighted.Size = New System.Drawing.Size(120, 16)
+        Me.radWeighted.TabIndex = 12
+        Me.radWeighted.Text = "Weighted Random"
+        Me.ttInteger.SetToolTip(Me.radWeighted, "Specify random dates and give certain ranges more or less weight.")
+        '
+        'txtWeight
+        '
+        Me.txtWeight.Location = New System.Drawing.Point(16, 166)
+        Me.txtWeight.Name = "txtWeight"
+        Me.txtWeight.Size = New System.Drawing.Size(44, 20)
+        Me.txtWeight.TabIndex = 13
+        Me.ttInteger.SetToolTip(Me.txtWeight, "Weight of the new range")
+        '
+        'dtpWeightMin
+        '
+        Me.dtpWeightMin.Format = System.Windows.Forms.DateTimePickerFormat.Short
+        Me.dtpWeightMin.Location = New System.Drawing.Point(64, 166)
+        Me.dtpWeightMin.Name = "dtpWeightMin"
+        Me.dtpWeightMin.Size = New System.Drawing.Size(96, 20)
+        Me.dtpWeightMin.TabIndex = 14
+        Me.ttInteger.SetToolTip(Me.dtpWeightMin, "Start of the new range")
+        '
+        'dtpWeightMax
+        '
+        Me.dtpWeightMax.Format = System.Windows.Forms.DateTimePickerFormat.Short
+        Me.dtpWeightMax.Location = New System.Drawing.Point(164, 166)
+        Me.dtpWeightMax.Name = "dtpWeightMax"
+        Me.dtpWeightMax.Size = New System.Drawing.Size(96, 20)
+        Me.dtpWeightMax.TabIndex = 15
+        Me.ttInteger.SetToolTip(Me.dtpWeightMax, "End of the new range")
+        '
+        'btnAddWeight
+        '
+        Me.btnAddWeight.Location = New System.Drawing.Point(264, 166)
+        Me.btnAddWeight.Name = "btnAddWeight"
+        Me.btnAddWeight.Size = New System.Drawing.Size(48, 21)
+        Me.btnAddWeight.TabIndex = 16
+        Me.btnAddWeight.Text = "Add"
+        Me.ttInteger.SetToolTip(Me.btnAddWeight, "Add the range to the list")
+        '
+        'btnDeleteWeight
+        '
+        Me.btnDeleteWeight.Location = New System.Drawing.Point(316, 166)
+        Me.btnDeleteWeight.Name = "btnDeleteWeight"
+        Me.btnDeleteWeight.Size = New System.Drawing.Size(48, 21)
+        Me.btnDeleteWeight.TabIndex = 17
+        Me.btnDeleteWeight.Text = "Delete"
+        Me.ttInteger.SetToolTip(Me.btnDeleteWeight, "Remove the selected range")
+        '
+        'grdWeights
+        '
+        Me.grdWeights.AutoSize = True
+        Me.grdWeights.Location = New System.Drawing.Point(16, 192)
+        Me.grdWeights.Name = "grdWeights"
+        Me.grdWeights.Size = New System.Drawing.Size(348, 100)
+        Me.grdWeights.TabIndex = 18
+        '
+        'grpControls
+        '
+        Me.grpControls.Controls.Add(Me.txtSQL)
+        Me.grpControls.Controls.Add(Me.btnSpecifySQL)
+        Me.grpControls.Controls.Add(Me.radFromSQL)
+        Me.grpControls.Controls.Add(Me.radDefault)
+        Me.grpControls.Controls.Add(Me.radFieldSelect)
+        Me.grpControls.Controls.Add(Me.cboFieldSelect)
+        Me.grpControls.Controls.Add(Me.radRandom)
+        Me.grpControls.Controls.Add(Me.dtpRandomStart)
+        Me.grpControls.Controls.Add(Me.lblRandomTo)
+        Me.grpControls.Controls.Add(Me.dtpRandomEnd)
+        Me.grpControls.Controls.Add(Me.radIncrementing)
+        Me.grpControls.Controls.Add(Me.dtpIncStart)
+        Me.grpControls.Controls.Add(Me.lblIncBy)
+        Me.grpControls.Controls.Add(Me.txtIncBy)
+        Me.grpControls.Controls.Add(Me.cboIncUnit)
+        Me.grpControls.Controls.Add(Me.radWeighted)
+        Me.grpControls.Controls.Add(Me.txtWeight)
+        Me.grpControls.Controls.Add(Me.dtpWeightMin)
+        Me.grpControls.Controls.Add(Me.dtpWeightMax)
+        Me.grpControls.Controls.Add(Me.btnAddWeight)
+        Me.grpControls.Controls.Add(Me.btnDeleteWeight)
+        Me.grpControls.Controls.Add(Me.grdWeights)
+        Me.grpControls.Location = New System.Drawing.Point(4, 52)
+        Me.grpControls.Name = "grpControls"
+        Me.grpControls.Size = New System.Drawing.Size(376, 300)
+        Me.grpControls.TabIndex = 14
+        Me.grpControls.TabStop = False
+        Me.grpControls.Text = "Define Rules for Date Field"
+        '
+        'frmDefineFieldDate
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.ClientSize = New System.Drawing.Size(388, 389)
+        Me.Controls.Add(Me.btnOk)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.txtField)
+        Me.Controls.Add(Me.txtFieldType)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.grpControls)
+        Me.Controls.Add(Me.btnCancel)
+        Me.Name = "frmDefineFieldDate"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Define Date Field"
+        Me.grpControls.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class
