@@ -226,6 +226,8 @@ Public Module Sql
                         Continue While
                     ElseIf lw = "isnull" AndAlso nx.T = "(" Then
                         o = "coalesce"
+                    ElseIf lw = "count" AndAlso nx.T = "(" Then
+                        o = "cast(count" ' SQL Server's COUNT is an int
                     ElseIf lw = "convert" AndAlso nx.T = "(" Then
                         Dim e = Close(s, i + 1), j = i + 2, ty = MapType(s, j, True)
                         Dim args = Parts(s, j + 1, e)
@@ -269,7 +271,10 @@ Public Module Sql
                 Case Else
                     o = t.T
                     If t.T = "(" Then frames.Push(If(i > a AndAlso s(i - 1).K = "w"c, prev, ""))
-                    If t.T = ")" AndAlso frames.Count > 0 Then closeTops(frames.Count) : frames.Pop()
+                    If t.T = ")" AndAlso frames.Count > 0 Then
+                        closeTops(frames.Count)
+                        If frames.Pop() = "count" Then o = ") as int)"
+                    End If
                     If t.T = "::" AndAlso nx.K = "w"c Then sb.Append(" jsx.") : glue = True : i += 1 : Continue While
             End Select
             If o <> "" Then
