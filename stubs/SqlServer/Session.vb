@@ -22,7 +22,7 @@ End Class
 Public Class Session
     Private ReadOnly client As Net.Sockets.TcpClient, pipe As TdsPipe
     Private pg As NpgsqlConnection, user As String, pwd As String, db As String, loginDb As String
-    Private w As TdsWriter, noCount As Boolean, cmd As NpgsqlCommand, cancelled As Boolean, busy As Boolean
+    Private w As TdsWriter, noCount As Boolean, cmd As NpgsqlCommand, batch As NpgsqlBatch, cancelled As Boolean, busy As Boolean
     Private Const More = TdsWriter.DoneMore
 
     Sub New(c As Net.Sockets.TcpClient)
@@ -52,7 +52,7 @@ Public Class Session
                                          Log("next message: " & If(t.Result?.Type.ToString(), "none"))
                                          If busy AndAlso (t.Result Is Nothing OrElse t.Result.Type = 6) Then
                                              cancelled = True
-                                             Try : cmd?.Cancel() : Catch : End Try
+                                             Try : cmd?.Cancel() : batch?.Cancel() : Catch : End Try
                                          End If
                                      End Sub)
                 Try
@@ -205,8 +205,40 @@ Public Class Session
     Private Sub RunAll(ss As List(Of Stmt), vars As Dictionary(Of String, PVar), inProc As Boolean)
         Dim i = 0
         While i < ss.Count AndAlso Not cancelled
-            If Not RunBlock(ss, i, vars, inProc) Then Exit While
+            Dim n = 0 ' plain INSERT/UPDATE/DELETE statements in a row go to PostgreSQL together
+            While i + n < ss.Count AndAlso n < 500 AndAlso {"insert", "update", "delete"}.Contains(ss(i + n).W(0)) AndAlso Not ss(i + n).T.Exists(Function(t) t.K = "v"c)
+                n += 1
+            End While
+            If n > 1 Then
+                RunDml(ss.GetRange(i, n), inProc) : i += n
+            ElseIf Not RunBlock(ss, i, vars, inProc) Then
+                Exit While
+            End If
         End While
+    End Sub
+
+    ''' <summary>Runs DML statements in one round trip, each in its own transaction (an error barrier
+    ''' after each), as SQL Server runs a batch's statements one by one.</summary>
+    Private Sub RunDml(ss As List(Of Stmt), inProc As Boolean)
+        Using b As New NpgsqlBatch(pg) With {.EnableErrorBarriers = True}
+            For Each st In ss
+                b.BatchCommands.Add(New NpgsqlBatchCommand(Emit(st.T, 0, st.T.Count)))
+            Next
+            batch = b
+            Try
+                b.ExecuteNonQuery()
+            Catch ex As NpgsqlException
+            End Try
+            batch = Nothing
+            For k = 0 To ss.Count - 1
+                Dim n = b.BatchCommands(k).RecordsAffected, verb = ss(k).W(0)
+                If n >= 0 Then
+                    w.Done(Tk(inProc), More Or If(noCount, 0, TdsWriter.DoneCount), {&HC3, &HC5, &HC4}(Array.IndexOf({"insert", "update", "delete"}, verb)), n)
+                ElseIf Not cancelled Then
+                    RunStmt(ss(k), Nothing, inProc) ' a failed one runs again on its own, for its error
+                End If
+            Next
+        End Using
     End Sub
 
     ''' <summary>Runs the statement or block at i and moves i past it; False after RETURN.</summary>
