@@ -49,7 +49,6 @@ Public Class Session
                 ' The next message can only be an ATTENTION: it cancels the running statement.
                 pending = Task.Run(Function() pipe.Read())
                 pending.ContinueWith(Sub(t)
-                                         Log("next message: " & If(t.Result?.Type.ToString(), "none"))
                                          If busy AndAlso (t.Result Is Nothing OrElse t.Result.Type = 6) Then
                                              cancelled = True
                                              Try : cmd?.Cancel() : batch?.Cancel() : Catch : End Try
