@@ -1,0 +1,47 @@
+Public Class StartTests
+    ''' <summary>frmMain starts as the program starts it (no arguments): the About box, then the
+    ''' evaluation notice; frmRegister's refused check keeps the evaluation limits.</summary>
+    <Fact>
+    Public Sub StartsInEvaluationAndARefusedRegistrationKeepsTheLimits()
+        Dim shown As New List(Of String)
+        Dim frm As New frmMain
+        Dim mnuRegister As MenuItem = frm.Menu.MenuItems(2).MenuItems(1)
+        ModalDialogs.Run(
+            Sub()
+                frm.Show()
+                Assert.False(JSSettings.Registered)
+                mnuRegister.PerformClick()
+                Dim child As New Form With {.MdiParent = frm}
+                child.Show()
+                frm.Menu.MenuItems(0).MenuItems(0).PerformClick()
+            End Sub,
+            Sub(dlg)
+                If TypeOf dlg Is JSMessageBox Then
+                    shown.Add(ModalDialogs.MessageText(dlg))
+                    ModalDialogs.Click(dlg, "Ok")
+                    Return
+                End If
+                shown.Add(dlg.Name)
+                If dlg.Name = "frmRegister" Then
+                    dlg.Controls.Find("txtCompany", True)(0).Text = "Acme"
+                    dlg.Controls.Find("txtIndividual", True)(0).Text = "Pat"
+                    dlg.Controls.Find("txtRegKey", True)(0).Text = "1234-5678"
+                    ' Posted, so the refusal's message box is answered by the next tick.
+                    dlg.BeginInvoke(Sub()
+                                        ModalDialogs.Click(dlg, "Register")
+                                        ModalDialogs.Click(dlg, "Cancel")
+                                    End Sub)
+                Else
+                    ModalDialogs.Click(dlg, "Ok")
+                End If
+            End Sub)
+        frm.Close()
+        Assert.Equal(5, shown.Count)
+        Assert.Equal({"frmAbout", "frmNag", "frmRegister"}, shown.Take(3))
+        Assert.StartsWith("Registration failed.", shown(3))
+        Assert.Contains("only one profile open at a time", shown(4))
+        Assert.False(JSSettings.Registered)
+        Assert.Equal("Acme", JSSettings.CompanyName)
+        Assert.True(mnuRegister.Visible)
+    End Sub
+End Class
