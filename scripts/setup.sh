@@ -1,8 +1,9 @@
 #!/usr/bin/env bash
 # Installs what JumpStart needs on Debian: Mono to run it, Xvfb for its windows without a display,
-# PostgreSQL behind the SQL Server stand-in (stubs/SqlServer), CUPS with a PDF printer for reports.
+# PostgreSQL behind the SQL Server stand-in (stubs/SqlServer), CUPS with a PDF printer for reports,
+# xchm and xdg-utils to open its help (JumpStartHelp.chm).
 set -euo pipefail
-packages=(mono-complete xvfb xauth postgresql cups printer-driver-cups-pdf)
+packages=(mono-complete xvfb xauth postgresql cups printer-driver-cups-pdf xchm xdg-utils)
 if ! dpkg -s "${packages[@]}" >/dev/null 2>&1; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${packages[@]}" >/dev/null
