@@ -254,6 +254,8 @@ Partial Public Class frmMain
             Dim fiJSHelp As New System.IO.FileInfo("JumpStartHelp.chm")
 
             Dim objProcessInfo As New System.Diagnostics.ProcessStartInfo(fiJSHelp.FullName)
+            ' Mono's shell execute no longer opens documents; on Unix xdg-open hands the file to the system's viewer.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then objProcessInfo = New System.Diagnostics.ProcessStartInfo("xdg-open", """" & fiJSHelp.FullName & """")
             objProcessInfo.WindowStyle = ProcessWindowStyle.Normal
             Dim objProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(objProcessInfo)
 
