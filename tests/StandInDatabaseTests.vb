@@ -96,4 +96,63 @@ Public Class StandInDatabaseTests
         Assert.Equal(3, CInt(Scalar("Select Count(*) From dbo.Orders o Join dbo.Customer c On c.Id = o.CustomerId Where o.OrderDate > '2000-01-01'")))
         Assert.Contains(colMessages, Function(s) s.StartsWith("The evaluation version"))
     End Sub
+
+    ''' <summary>The profile window of a database on the stand-in: a field defined through its form
+    ''' and a new table order are what the saved profile holds when it is read again.</summary>
+    <Fact>
+    Public Sub ProfileWindowSettingsAreSavedInTheProfile()
+        MakeDatabase()
+        Dim db As New JSDatabase()
+        db.Open(SqlStandIn.ConnStr(DBName))
+        Dim strProfile As String = IO.Path.Combine(IO.Path.GetTempPath(), "standin-test.jsprofile")
+        Dim strCaption As String = ""
+        Dim main As New frmMain
+        ModalDialogs.Run(
+            Sub()
+                main.Show()
+                Dim view As New frmDatabaseView(main)
+                view.MdiParent = main
+                view.AssignDatabase(db)
+                view.Show()
+                view.tvSchema.SelectedNode = FindNode(view.tvSchema.Nodes, "Amount")
+                view.btnDefineField.PerformClick()
+                view.SetTableGenOrder()
+                view.Write(strProfile)
+            End Sub,
+            Sub(dlg)
+                If TypeOf dlg Is frmDefineFieldFloat Then
+                    Dim frm = CType(dlg, frmDefineFieldFloat)
+                    strCaption = frm.Text
+                    frm.radRandom.PerformClick()
+                    frm.txtRandomMin.Text = "5"
+                    frm.txtRandomMax.Text = "7.5"
+                    frm.btnOk.PerformClick()
+                ElseIf TypeOf dlg Is frmSetTableGenOrder Then
+                    Dim frm = CType(dlg, frmSetTableGenOrder)
+                    frm.lstOrder.SelectedItem = "dbo.Orders"
+                    frm.btnMoveUp.PerformClick()
+                    frm.btnOk.PerformClick()
+                Else
+                    ModalDialogs.Click(dlg, "Ok")
+                End If
+            End Sub)
+        main.Close()
+        Assert.EndsWith(" - dbo.Orders", strCaption)
+        Dim reread As New JSDatabase()
+        reread.ReadProfile(strProfile, SqlStandIn.ConnStr(DBName))
+        Assert.Equal({"dbo.Orders", "dbo.Customer"}, reread.GetTableGenOrder())
+        Dim amount = CType(reread.Tables.ItemByName("dbo.Orders").Fields.ItemByName("Amount"), JSField_Float)
+        Assert.Equal(JSField.enumFillTypes.ftPureRandom, amount.GenType)
+        Assert.Equal(2, amount.LoadStatus)
+        Assert.Equal(7.5, amount.RandomMax)
+    End Sub
+
+    Private Shared Function FindNode(ByVal colNodes As TreeNodeCollection, ByVal strText As String) As TreeNode
+        For Each node As TreeNode In colNodes
+            If node.Text = strText Then Return node
+            Dim found As TreeNode = FindNode(node.Nodes, strText)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
 End Class
