@@ -1,12 +1,10 @@
-Imports System.Drawing.Printing
-
 ''' <summary>A RichTextBox that prints its text page by page.</summary>
 Public Class PrintableRTB
     Inherits System.Windows.Forms.RichTextBox
 
     ''' <summary>Draws the text from charFrom up to charTo that fits inside the page's margins
     ''' (or only measures it) and returns the first character of the next page.</summary>
-    Public Function FormatRange(ByVal measureOnly As Boolean, ByVal e As PrintPageEventArgs, ByVal charFrom As Integer, ByVal charTo As Integer) As Integer
+    Public Function FormatRange(ByVal measureOnly As Boolean, ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal charFrom As Integer, ByVal charTo As Integer) As Integer
         Dim strText As String = Me.Text
         charTo = Math.Min(charTo, strText.Length)
         If charFrom >= charTo Then Return charTo
