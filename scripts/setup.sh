@@ -10,5 +10,6 @@ if ! dpkg -s "${packages[@]}" >/dev/null 2>&1; then
 fi
 # Printing: CUPS with its PDF printer as the default, so Print writes a PDF under ~/PDF.
 pgrep -x cupsd >/dev/null || cupsd
+for _ in $(seq 50); do lpstat -r >/dev/null 2>&1 && break; sleep 0.2; done
 lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd
 lpadmin -d PDF
