@@ -68,6 +68,15 @@ Public Class StandInDatabaseTests
     End Sub
 
     <Fact>
+    Public Sub AWrongPasswordLeavesTheDatabaseClosed()
+        MakeDatabase()
+        Dim db As New JSDatabase()
+        Dim ex = Assert.ThrowsAny(Of Exception)(Sub() db.Open(SqlStandIn.ConnStr(DBName).Replace("Password=" & SqlStandIn.Password, "Password=wrong")))
+        Assert.StartsWith("Connection state is Closed", ex.Message)
+        Assert.False(db.IsOpen)
+    End Sub
+
+    <Fact>
     Public Sub GenerateInsertsRowsAndCallsTheProcedure()
         MakeDatabase()
         Dim db As New JSDatabase()
