@@ -28,6 +28,18 @@ Public NotInheritable Class SqlStandIn
         Loop
     End Sub
 
+    ''' <summary>Drops a database on the stand-in, if it is there.</summary>
+    Public Shared Sub DropDatabase(ByVal strDatabase As String)
+        Using cn As New Data.SqlClient.SqlConnection(ConnStr("master"))
+            cn.Open()
+            Try
+                Call New Data.SqlClient.SqlCommand("Drop Database " & strDatabase, cn).ExecuteNonQuery()
+            Catch ex As Data.SqlClient.SqlException
+                ' Not there yet.
+            End Try
+        End Using
+    End Sub
+
     Private Shared Function Listening() As Boolean
         Try
             Using tcp As New Net.Sockets.TcpClient(Server, 1433)

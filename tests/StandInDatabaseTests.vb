@@ -10,13 +10,9 @@ Public Class StandInDatabaseTests
         If s_bolMade Then Exit Sub
         SqlStandIn.EnsureRunning()
         ProgramFolder.Prepare()
+        SqlStandIn.DropDatabase(DBName)
         Using cn As New SqlConnection(SqlStandIn.ConnStr("master"))
             cn.Open()
-            Try
-                Call New SqlCommand("Drop Database " & DBName, cn).ExecuteNonQuery()
-            Catch ex As SqlException
-                ' Not there yet.
-            End Try
             Call New SqlCommand("Create Database [" & DBName & "]", cn).ExecuteNonQuery()
         End Using
         Using cn As New SqlConnection(SqlStandIn.ConnStr(DBName))

@@ -9,7 +9,7 @@ Public Class SupportDatabaseTests
     Private Shared Function RunWizard() As List(Of String)
         If s_colWizardMessages IsNot Nothing Then Return s_colWizardMessages
         SqlStandIn.EnsureRunning()
-        DropDatabase()
+        SqlStandIn.DropDatabase(DBName)
         ProgramFolder.Prepare()
         s_colWizardMessages = New List(Of String)
         ModalDialogs.Run(
@@ -37,17 +37,6 @@ Public Class SupportDatabaseTests
     Private Shared Function Ctl(ByVal frm As Form, ByVal strName As String) As Control
         Return frm.Controls.Find(strName, True).Single()
     End Function
-
-    Private Shared Sub DropDatabase()
-        Using cn As New Data.SqlClient.SqlConnection(SqlStandIn.ConnStr("master"))
-            cn.Open()
-            Try
-                Call New Data.SqlClient.SqlCommand("Drop Database " & DBName, cn).ExecuteNonQuery()
-            Catch ex As Data.SqlClient.SqlException
-                ' Not there yet.
-            End Try
-        End Using
-    End Sub
 
     Private Shared Function Column(ByVal strQuery As String) As List(Of String)
         Dim dt As New Data.DataTable
