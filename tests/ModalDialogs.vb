@@ -3,23 +3,43 @@ Imports System.Linq
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>Test helper: answers the modal dialogs that the code under test opens. While Run's
-''' action goes, a timer hands each modal form, every time it is shown, to the answer.</summary>
+''' action goes, a timer hands each modal form, every time it is shown, to the answer. A dialog
+''' that the answer fails on, or leaves open for a minute, is closed, and Run then fails with its
+''' text.</summary>
 Public NotInheritable Class ModalDialogs
     Private Sub New()
     End Sub
 
     Public Shared Sub Run(ByVal action As Action, ByVal answer As Action(Of Form))
-        Dim answered As New HashSet(Of Form)
+        ProgramFolder.Prepare()
+        Dim answered As New Dictionary(Of Form, Date)
+        Dim colFailures As New List(Of String)
+        Dim fail = Sub(frm As Form, strWhy As String)
+                       colFailures.Add("""" & frm.Text & """ (" & MessageText(frm) & "): " & strWhy)
+                       frm.Close()
+                   End Sub
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick,
             Sub()
                 For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                    If frm.Visible AndAlso frm.Modal AndAlso answered.Add(frm) Then
-                        Dim shown As Form = frm
+                    If Not (frm.Visible AndAlso frm.Modal) Then Continue For
+                    Dim shown As Form = frm
+                    If Not answered.ContainsKey(shown) Then
+                        answered(shown) = Date.Now
                         AddHandler shown.VisibleChanged, Sub() If Not shown.Visible Then answered.Remove(shown)
                         ' Answered from the message loop, so that a dialog the answer opens is
                         ' answered too.
-                        shown.BeginInvoke(answer, shown)
+                        shown.BeginInvoke(New Action(
+                            Sub()
+                                Try
+                                    answer(shown)
+                                Catch ex As Exception
+                                    fail(shown, ex.Message)
+                                End Try
+                            End Sub))
+                    ElseIf Date.Now - answered(shown) > TimeSpan.FromMinutes(1) Then
+                        answered(shown) = Date.MaxValue
+                        fail(shown, "left open by the answer")
                     End If
                 Next
             End Sub
@@ -30,6 +50,7 @@ Public NotInheritable Class ModalDialogs
             tmr.Stop()
             tmr.Dispose()
         End Try
+        If colFailures.Count > 0 Then Throw New Xunit.Sdk.XunitException("Unanswered dialog " & String.Join(vbLf, colFailures))
     End Sub
 
     ''' <summary>The text a JSMessageBox shows.</summary>
