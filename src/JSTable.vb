@@ -187,6 +187,7 @@ Public Class JSTable
         If Not oneField Is Nothing Then
           oneField.Identity = TFProcessNull.GetBoolean(dtTableCols.Rows(i).Item("Idty"))
           oneField.TypeName = dtTableCols.Rows(i).Item("Type").ToString
+          oneField.Ordinal = TFProcessNull.GetInt32(dtTableCols.Rows(i).Item("Ord"))
           ' Only the text "YES" in any case counts as nullable.
           oneField.Nullable = IIf(UCase(dtTableCols.Rows(i).Item("Nullable").ToString) = "YES", _
               True, False)

@@ -461,6 +461,7 @@ Public Class JSStoredProcedure
                 End If
 
                 objParam.TypeName = objTable.Rows(j)("Type").ToString
+                objParam.Ordinal = TFProcessNull.GetInt32(objTable.Rows(j)("Ord"))
 
                 m_objParameters.Add(objParam)
 

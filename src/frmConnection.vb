@@ -19,9 +19,7 @@ Public Class frmConnection
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         strConnStr = "" 'clear the string
-        ' Hide rather than Close keeps the form alive so the caller can still read
-        ' ConnectionString.
-        Me.Hide()
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub btnOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpen.Click
@@ -39,7 +37,7 @@ Public Class frmConnection
                 strConnStr = strConnStr & "Integrated Security=SSPI;"
             End If
 
-            Me.Hide()
+            Me.DialogResult = DialogResult.OK
         Catch err As Exception
             Dim HandleError As New TFError(False)
             HandleError.HandleError(err)

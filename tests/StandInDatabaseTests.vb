@@ -53,6 +53,7 @@ Public Class StandInDatabaseTests
         Assert.Equal("dbo.Customer", orders.Fields.ItemByName("CustomerId").ForeignKeyTable)
         Assert.Equal("Id", orders.Fields.ItemByName("CustomerId").ForeignKeyField)
         Assert.IsType(Of JSField_Date)(orders.Fields.ItemByName("OrderDate"))
+        Assert.Equal(3, orders.Fields.ItemByName("OrderDate").Ordinal)
         Assert.Equal("(getdate())", orders.Fields.ItemByName("OrderDate").DefaultValue)
         Assert.Equal("When the order was placed", orders.Fields.ItemByName("OrderDate").Description)
         Assert.IsType(Of JSField_Float)(orders.Fields.ItemByName("Amount"))
@@ -61,6 +62,7 @@ Public Class StandInDatabaseTests
         Dim proc As JSStoredProcedure = db.Procedures.ItemByName("dbo.AddCustomer")
         Assert.IsType(Of JSParameter_String)(proc.Parameters.ItemByName("@Name"))
         Assert.Equal(40, CType(proc.Parameters.ItemByName("@Name"), JSParameter_String).MaxLength)
+        Assert.Equal(2, proc.Parameters.ItemByName("@Email").Ordinal)
     End Sub
 
     <Fact>
