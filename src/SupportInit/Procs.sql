@@ -58,6 +58,7 @@ GO
 Create Procedure dbo.GetEmailAddresses
 As
 Select Top 1 Lower(F.Name + '.' + L.Name) + '@' + D.Name As Name
-From dbo.FirstNames F Cross Join dbo.LastNames L Cross Join dbo.Domains D
-Order By NewID()
+From (Select Top 1 Name From dbo.FirstNames Order By NewID()) F
+Cross Join (Select Top 1 Name From dbo.LastNames Order By NewID()) L
+Cross Join (Select Top 1 Name From dbo.Domains Order By NewID()) D
 GO

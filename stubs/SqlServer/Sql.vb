@@ -248,6 +248,7 @@ Public Module Sql
                             Case "clustered", "nonclustered", "asc", "desc", "rowguidcol", "sparse" : o = ""
                             Case "collate", "textimage_on" : o = "" : i += 1
                             Case "on" : If nx.L = "primary" Then o = "" : i += 1
+                            Case "foreign" : If nx.L = "key" AndAlso i + 2 < b AndAlso s(i + 2).L = "references" Then o = "" : i += 1 ' a column's FOREIGN KEY REFERENCES
                             Case "not" : If nx.L = "for" Then o = "" : i += 2
                             Case "with"
                                 If nx.T = "(" Then
