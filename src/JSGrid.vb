@@ -183,9 +183,13 @@ Public Class JSGrid
 		'----------------------------------------------------------------
 
 		'----------------------------------------------------------------
-		' Insert the new row into the Data Table
+		' Insert the new row into the Data Table, unbound: Mono's DataGrid, bound to a table that
+		' hides its add-new line, fails on the first row added and then ignores every later
+		' change of the current row.
 		'
+		DataSource = Nothing
 		m_objDataTable.Rows.Add(objRow)
+		DataSource = m_objDataTable
 		'----------------------------------------------------------------
 
 		' Check the setting for auto sizing each of the columns to fit the data
@@ -306,9 +310,6 @@ Public Class JSGrid
 		' Set the mapping name of the data table
 		objTableStyle.MappingName = dtTableName
 
-		' Add the data grids tablestyle to the grid
-		Me.TableStyles.Add(objTableStyle)
-		Me.TableStyles(dtTableName).GridColumnStyles.Clear()
 
 		Dim strCurrentCell As String				' Contents of the current cell
 		Dim i As Integer							' Width of the vertical scroll bar
@@ -320,12 +321,16 @@ Public Class JSGrid
 			oCurrentTextBox.MappingName = oColumn.ColumnName
 			' Header text is the column name, not the caption set in AddColumn.
 			oCurrentTextBox.HeaderText = oColumn.ColumnName
-			Me.TableStyles(dtTableName).GridColumnStyles.Add(oCurrentTextBox)
+			objTableStyle.GridColumnStyles.Add(oCurrentTextBox)
 
 		Next
 
 		' Hide row headers
-		Me.TableStyles(0).RowHeadersVisible = False
+		objTableStyle.RowHeadersVisible = False
+
+		' Add the data grids tablestyle to the grid once it holds its columns: Mono's DataGrid
+		' lays out the columns of a style when it is added.
+		Me.TableStyles.Add(objTableStyle)
 
 		Try
 

@@ -41,14 +41,15 @@ Public Class DefineFieldFormsTests
     End Sub
 
     <Fact>
-    Public Sub StringParameterFormStoresWeightedListWithoutTheDeletedCurrentRow()
+    Public Sub StringParameterFormStoresWeightedListWithoutTheDeletedSelectedRow()
         Dim db As New JSDatabase()
         Dim prm As New JSParameter_String("@Name", 20, db)
         prm.TypeName = "varchar"
         ModalDialogs.Run(
             Sub() Call New frmDefineFieldString(prm, db).ShowDialog(),
             Sub(frm)
-                AddRows(frm, {"txtWeight", "txtString"}, {({"9", "X"}), ({"2", "A"}), ({"3", "%LN"})})
+                AddRows(frm, {"txtWeight", "txtString"}, {({"2", "A"}), ({"9", "X"}), ({"3", "%LN"})})
+                Ctl(Of JSGrid)(frm, "grdWeights").CurrentRowIndex = 1
                 ModalDialogs.Click(frm, "Delete")
                 ModalDialogs.Click(frm, "Ok")
             End Sub)

@@ -154,6 +154,23 @@ Public Class StandInDatabaseTests
         Assert.Equal(7.5, amount.RandomMax)
     End Sub
 
+    ''' <summary>View Current Contents: the grid shows the loaded table's columns and rows.</summary>
+    <Fact>
+    Public Sub DisplayRecordsShowsTheTable()
+        MakeDatabase()
+        Dim db As New JSDatabase()
+        db.Open(SqlStandIn.ConnStr(DBName))
+        Scalar("Insert Into dbo.Customer(Name) Values ('Ann')")
+        Dim strShown As String = ""
+        ModalDialogs.Run(Sub() Call New frmDisplayRecords(db, "dbo.Customer", 1).ShowDialog(),
+            Sub(frm)
+                Dim grd = CType(frm.Controls.Find("grdDisplay", True)(0), JSGrid)
+                strShown = grd.VisibleColumnCount & "|" & grd.VisibleRowCount
+                frm.Close()
+            End Sub)
+        Assert.Equal("3|1", strShown)
+    End Sub
+
     Private Shared Function FindNode(ByVal colNodes As TreeNodeCollection, ByVal strText As String) As TreeNode
         For Each node As TreeNode In colNodes
             If node.Text = strText Then Return node
