@@ -197,7 +197,7 @@ Public Class frmConflictReport
                 If fd.FieldSelectValue <> "" And fd.GenType = JumpStart.JSField.enumFillTypes.ftFieldSelect Then
 
                     'If it is then determine is the dependee is already in the stack of "parents"
-                    If InStack(Split(fd.FieldSelectValue, "."c)(0), objS) Then
+                    If InStack(TableOf(fd.FieldSelectValue), objS) Then
 
                         'If it is then we have a circular reference and can report on it
                         objS.Push(fd.FieldSelectValue)
@@ -208,7 +208,7 @@ Public Class frmConflictReport
 
                     Else
                         'If it isn't then Recurse on the foreign key table (ie dependant table)
-                        CheckDependencies(objS, Split(fd.FieldSelectValue, "."c)(0))
+                        CheckDependencies(objS, TableOf(fd.FieldSelectValue))
 
                     End If
 
@@ -225,17 +225,26 @@ Public Class frmConflictReport
         End Try
     End Sub
 
+    ''' <summary>The table of a "schema.table.field" entry: the text before its last dot.</summary>
+    Private Shared Function TableOf(ByVal strEntry As String) As String
+        Return strEntry.Substring(0, strEntry.LastIndexOf("."c))
+    End Function
+
+    ''' <summary>The field of a "schema.table.field" entry: the text after its last dot.</summary>
+    Private Shared Function FieldOf(ByVal strEntry As String) As String
+        Return strEntry.Substring(strEntry.LastIndexOf("."c) + 1)
+    End Function
+
     'This function is used to determine if a table name is currently in the tree (aka Stack) 
     Private Function InStack(ByVal str As String, ByVal objS As Stack) As Boolean
         Try
             'Loop through contents of stack
             Dim o As Object
             For Each o In objS
-                ' Only the text before the first "." is compared, so a table name that itself
-                ' contains a dot will not match. Option Compare Text makes the match
-                ' case-insensitive. An empty stack returns False, and so does a handled exception,
+                ' Only the table, the text before the last ".", is compared. Option Compare Text
+                ' makes the match case-insensitive. An empty stack returns False, and so does a handled exception,
                 ' because the function then falls through with its default value.
-                If str = Split(o.ToString, "."c)(0) Then
+                If str = TableOf(o.ToString) Then
                     Return True
                 End If
             Next
@@ -266,6 +275,7 @@ Public Class frmConflictReport
             Dim strField As String
 
             'Report on what the dependency info is
+            bolConflictsFound = True
             AddReportLine(Me.rtbReport, "'CIRC101 -   " & _
             "While checking database for circular references, Jump Start found the following chain " & _
             "of dependencies." & vbCrLf, Color.Red, False, False, False, 8)
@@ -275,13 +285,13 @@ Public Class frmConflictReport
 
                 AddReportLine(Me.rtbReport, Space((Math.Abs(i - UBound(objArray)) * 2)) & objArray(i).ToString, True, False, False, 8)
                 AddReportLine(Me.rtbReport, " is dependent on table ", False, False, False, 8)
-                AddReportLine(Me.rtbReport, Split(objArray(i - 1).ToString, "."c)(0), True, False, False, 8)
+                AddReportLine(Me.rtbReport, TableOf(objArray(i - 1).ToString), True, False, False, 8)
 
                 'Determine how the first table is referenced to the second (through a foreign key or through field select.
-                strTable = Split(objArray(i).ToString, "."c)(0)
+                strTable = TableOf(objArray(i).ToString)
                 ' This relies on every entry having the "Table.Field" form written by
-                ' CheckDependencies. Only the first two pieces are used.
-                strField = Split(objArray(i).ToString, "."c)(1)
+                ' CheckDependencies; the table itself may hold a dot ("schema.table").
+                strField = FieldOf(objArray(i).ToString)
                 ' The foreign key is tested first. A field that has both a foreign key and a field
                 ' select is labelled "via Foreign Key", whichever link closed the cycle.
                 If m_JSDB.Tables.ItemByName(strTable).Fields.ItemByName(strField).ForeignKeyTable <> "" Then
@@ -344,7 +354,7 @@ Public Class frmConflictReport
 
                     Case JSField.enumFillTypes.ftFieldSelect
                         'Check maxlength of field supplying selection from database then check maxlength of field generating data
-                        Dim objSupplyField As JSField_String = CType(m_JSDB.Tables.ItemByName(Split(fld.FieldSelectValue, "."c)(0)).Fields.ItemByName(Split(fld.FieldSelectValue, "."c)(1)), JSField_String)
+                        Dim objSupplyField As JSField_String = CType(m_JSDB.Tables.ItemByName(TableOf(fld.FieldSelectValue)).Fields.ItemByName(FieldOf(fld.FieldSelectValue)), JSField_String)
 
                         ' For example, a supplying field of MaxLength 50 feeding a field of
                         ' MaxLength 20 is reported. Equal lengths are not.
@@ -445,7 +455,7 @@ Public Class frmConflictReport
                     Case JSParameter.enumFillTypes.ftFieldSelect
                         'We need to check the FieldSelectValue data source against the MaxLength specified 
                         'Check maxlength of field supplying selection from database then check maxlength of field generating data
-                        Dim objSupplyField As JSField_String = CType(m_JSDB.Tables.ItemByName(Split(prm.FieldSelectValue, "."c)(0)).Fields.ItemByName(Split(prm.FieldSelectValue, "."c)(1)), JSField_String)
+                        Dim objSupplyField As JSField_String = CType(m_JSDB.Tables.ItemByName(TableOf(prm.FieldSelectValue)).Fields.ItemByName(FieldOf(prm.FieldSelectValue)), JSField_String)
 
                         ' For parameters too, the field select must name a JSField_String column
                         ' in a profile table. Otherwise the CType throws and the rest of this

@@ -171,6 +171,35 @@ Public Class StandInDatabaseTests
         Assert.Equal("3|1", strShown)
     End Sub
 
+    ''' <summary>Generation Conflict Check follows a Field Select ("schema.table.field") to its
+    ''' table: a lookup into the table the foreign key names is no cycle; two tables selecting
+    ''' from each other are.</summary>
+    <Fact>
+    Public Sub ConflictCheckReportsOnlyRealCycles()
+        MakeDatabase()
+        Dim db As New JSDatabase()
+        db.Open(SqlStandIn.ConnStr(DBName))
+        db.Tables.ItemByName("dbo.Orders").Gen = True
+        CType(db.Tables.ItemByName("dbo.Orders").Fields.ItemByName("CustomerId"), JSField_Integer).SetGenerationInfo(JSField.enumFillTypes.ftFieldSelect, "dbo.Customer.Id")
+        Dim strLookup As String = ConflictReport(db)
+        CType(db.Tables.ItemByName("dbo.Customer").Fields.ItemByName("Name"), JSField_String).SetGenerationInfo(JSField.enumFillTypes.ftFieldSelect, "dbo.Orders.Note")
+        Dim strCycle As String = ConflictReport(db)
+        Assert.DoesNotContain("CIRC101", strLookup)
+        Assert.Contains("CIRC101", strCycle)
+        Assert.Contains("is dependent on table dbo.Customer", strCycle)
+        Assert.Contains("is dependent on table dbo.Orders", strCycle)
+    End Sub
+
+    Private Shared Function ConflictReport(ByVal db As JSDatabase) As String
+        Dim strReport As String = Nothing
+        ModalDialogs.Run(Sub() Call New frmConflictReport(db).ShowDialog(),
+            Sub(frm)
+                strReport = frm.Controls.Find("rtbReport", True)(0).Text
+                frm.Close()
+            End Sub)
+        Return strReport
+    End Function
+
     Private Shared Function FindNode(ByVal colNodes As TreeNodeCollection, ByVal strText As String) As TreeNode
         For Each node As TreeNode In colNodes
             If node.Text = strText Then Return node
