@@ -130,7 +130,11 @@ Public Class JSField_Boolean
         Try
             Select Case Me.GenType
                 Case enumFillTypes.ftDefault
-                    strValue = Me.Generate_FromSQL(m_objDBConn, "Select " & Me.DefaultValue)
+                    If Me.DefaultValue <> "" Then
+                        strValue = Me.Generate_FromSQL(m_objDBConn, "Select " & Me.DefaultValue)
+                    Else
+                        strValue = "Null"
+                    End If
 
                 Case enumFillTypes.ftWeightedRandom
                     strValue = Me.Generate_WeightedRandom()

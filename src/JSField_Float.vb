@@ -308,7 +308,7 @@ Public Class JSField_Float
             Select Case Me.GenType
                 Case enumFillTypes.ftDefault
                     ' The database evaluates the default expression through "Select <default>". An
-                    ' empty default yields Nothing.
+                    ' empty default yields Null.
                     If Me.DefaultValue <> "" Then
                         retval = Me.Generate_FromSQL(m_objDBConn, "Select " & Me.DefaultValue)
                     Else
@@ -336,8 +336,9 @@ Public Class JSField_Float
                     End If
 
             End Select
-            ' Overwritten even with Nothing. Only an exception before this line keeps the previous
-            ' value.
+            ' A missing value is written as Null. Only an exception before this line keeps the
+            ' previous value.
+            If retval Is Nothing Then retval = "Null"
             m_strLastGeneratedValue = retval
 
             Return (retval)

@@ -284,7 +284,7 @@ Public Class JSField_Integer
             Select Case Me.GenType
                 Case enumFillTypes.ftDefault
                     ' The default expression is evaluated by the database as "Select <default>".
-                    ' An empty default yields Nothing.
+                    ' An empty default yields Null.
                     If Me.DefaultValue <> "" Then
                         retval = Me.Generate_FromSQL(m_objDBConn, "Select " & Me.DefaultValue)
                     Else
@@ -312,8 +312,9 @@ Public Class JSField_Integer
                     End If
 
             End Select
-            ' Overwritten even with Nothing. Only an exception before this line leaves the
+            ' A missing value is written as Null. Only an exception before this line keeps the
             ' previous value.
+            If retval Is Nothing Then retval = "Null"
             m_strLastGeneratedValue = retval
 
             Return (retval)

@@ -19,8 +19,9 @@ Public Class StandInDatabaseTests
             cn.Open()
             For Each strSQL As String In {
                 "Create Table dbo.Customer (Id int Identity(1,1) Primary Key, Name varchar(40) Not Null, Email nvarchar(60) Null Unique)",
-                "Create Table dbo.Orders (OrderId int Identity(1,1) Primary Key, CustomerId int Not Null References dbo.Customer(Id), " &
-                    "OrderDate datetime Not Null Default (getdate()), Amount decimal(10,2) Null, Active bit Not Null Default ((1)), Note text Null)",
+                "Create Table dbo.Orders (OrderId int Identity(1,1) Primary Key, CustomerId int Not Null Foreign Key References dbo.Customer(Id), " &
+                    "OrderDate datetime Not Null Default (getdate()), Amount decimal(10,2) Null, Active bit Not Null Default ((1)), Note text Null, " &
+                    "Qty int Null, Paid bit Null)",
                 "exec sp_addextendedproperty 'MS_Description', 'When the order was placed', 'user', 'dbo', 'table', 'Orders', 'column', 'OrderDate'",
                 "Create Procedure dbo.AddCustomer @Name varchar(40), @Email nvarchar(60) = null As Insert Into dbo.Customer(Name, Email) Values (@Name, @Email)"}
                 Call New SqlCommand(strSQL, cn).ExecuteNonQuery()
@@ -86,7 +87,6 @@ Public Class StandInDatabaseTests
         CType(customer.Fields.ItemByName("Email"), JSField_String).SetGenerationInfo(JSField.enumFillTypes.ftPureRandom, 12, 20)
         Dim orders As JSTable = db.Tables.ItemByName("dbo.Orders")
         orders.Gen = True : orders.MinRecCount = "3" : orders.MaxRecCount = "3"
-        CType(orders.Fields.ItemByName("Amount"), JSField_Float).SetGenerationInfo(JSField.enumFillTypes.ftPureRandom, 1.5, 99.5)
         CType(orders.Fields.ItemByName("CustomerId"), JSField_Integer).SetGenerationInfo(JSField.enumFillTypes.ftFieldSelect, "dbo.Customer.Id")
         Dim proc As JSStoredProcedure = db.Procedures.ItemByName("dbo.AddCustomer")
         proc.Gen = True : proc.MinRunCount = "2" : proc.MaxRunCount = "2"
@@ -100,7 +100,8 @@ Public Class StandInDatabaseTests
             End Sub)
         Assert.False(db.AbortGen, String.Join(vbLf, colMessages))
         Assert.Equal(lngBefore + 6, CLng(Scalar("Select Count(*) From dbo.Customer")))
-        Assert.Equal(3, CInt(Scalar("Select Count(*) From dbo.Orders o Join dbo.Customer c On c.Id = o.CustomerId Where o.OrderDate > '2000-01-01'")))
+        Assert.Equal(3, CInt(Scalar("Select Count(*) From dbo.Orders o Join dbo.Customer c On c.Id = o.CustomerId Where o.OrderDate > '2000-01-01' And o.Active = 1 " &
+            "And o.Amount Is Null And o.Qty Is Null And o.Paid Is Null")))
         Assert.Contains(colMessages, Function(s) s.StartsWith("The evaluation version"))
     End Sub
 
