@@ -10,13 +10,17 @@ Public Class PrintableRTB
         If charFrom >= charTo Then Return charTo
         strText = strText.Substring(charFrom, charTo - charFrom)
         Dim fmtPage As New StringFormat(StringFormatFlags.LineLimit)
+        ' Work in points: Mono's libgdiplus lays text out in the printer's points whatever the page unit,
+        ' so text laid out in hundredths of an inch ran past the margins, which cut it off.
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        Dim rectPage As New RectangleF(e.MarginBounds.X * 0.72F, e.MarginBounds.Y * 0.72F, e.MarginBounds.Width * 0.72F, e.MarginBounds.Height * 0.72F)
         Dim intFitted As Integer
         Dim intLines As Integer
-        e.Graphics.MeasureString(strText, Me.Font, New SizeF(e.MarginBounds.Width, e.MarginBounds.Height), fmtPage, intFitted, intLines)
+        e.Graphics.MeasureString(strText, Me.Font, rectPage.Size, fmtPage, intFitted, intLines)
         ' A page always takes at least one character, so printing ends.
         If intFitted < 1 Then intFitted = 1
         If Not measureOnly Then
-            e.Graphics.DrawString(strText.Substring(0, intFitted), Me.Font, Brushes.Black, e.MarginBounds, fmtPage)
+            e.Graphics.DrawString(strText.Substring(0, intFitted), Me.Font, Brushes.Black, rectPage, fmtPage)
         End If
         Return charFrom + intFitted
     End Function

@@ -97,24 +97,40 @@ Public Class SharedPiecesTests
         Assert.Equal({"apple", "fig", "pear"}, tree.SortedList())
     End Sub
 
+    ''' <summary>libgdiplus lays text out in device units whatever the page unit: a printer's points under
+    ''' hundredths of an inch, here 1/72 inch pixels under Document units. Long lines must reach the
+    ''' pages whole and once: the pages' ink is the ink of the whole text.</summary>
     <Fact>
     Public Sub PrintableRTBPrintsEveryCharacterOncePageByPage()
         Dim rtb As New PrintableRTB()
-        rtb.Text = String.Join(vbLf, Enumerable.Range(1, 200).Select(Function(i) "Line " & i))
+        rtb.Text = String.Join(vbLf, Enumerable.Range(1, 40).Select(Function(i) "Line " & i & String.Concat(Enumerable.Repeat(" somewhat lengthy wording", 6))))
+        Dim ink = Function(b As Bitmap) Enumerable.Range(0, b.Width * b.Height).Sum(Function(p) 255L - b.GetPixel(p Mod b.Width, p \ b.Width).G)
+        Dim whole As New Bitmap(2000, 1000)
+        whole.SetResolution(72, 72)
+        Using g = Graphics.FromImage(whole)
+            g.Clear(Color.White)
+            g.DrawString(rtb.Text, rtb.Font, Brushes.Black, 0, 0)
+        End Using
         Dim bmp As New Bitmap(850, 1100)
+        bmp.SetResolution(72, 72)
         Dim pages As Integer
+        Dim printed As Long
         Dim nextChar As Integer = 0
         Using g = Graphics.FromImage(bmp)
             Do
+                g.Clear(Color.White)
+                g.PageUnit = GraphicsUnit.Document
                 Dim e As New PrintPageEventArgs(g, New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), Nothing)
                 Dim after = rtb.FormatRange(False, e, nextChar, rtb.TextLength)
                 Assert.True(after > nextChar)
                 nextChar = after
                 pages += 1
+                printed += ink(bmp)
             Loop While nextChar < rtb.TextLength
         End Using
         rtb.FormatRangeDone()
         Assert.Equal(rtb.TextLength, nextChar)
         Assert.InRange(pages, 2, 50)
+        Assert.InRange(printed / ink(whole), 0.99, 1.01)
     End Sub
 End Class
