@@ -566,8 +566,6 @@ Public Class JSMessageBox
         Me.AutoSize = True
         Me.AutoSizeMode = AutoSizeMode.GrowAndShrink
         m_picIcon.SetBounds(12, 12, 32, 32)
-        m_lblText.AutoSize = True
-        m_lblText.MaximumSize = New Size(480, 0)
         m_lblText.Location = New Point(56, 12)
         m_pnlButtons.AutoSize = True
         m_pnlButtons.FlowDirection = FlowDirection.RightToLeft
@@ -577,6 +575,8 @@ Public Class JSMessageBox
     Public Overloads Function ShowDialog(ByVal strText As String, ByVal strCaption As String, ByVal enumButtons As JSMBButtonCombos, ByVal enumIcon As JSMBIcons) As JSMBReturns
         Me.Text = strCaption
         m_lblText.Text = strText
+        ' Sized to the text wrapped at 480 pixels: Mono does not wrap an AutoSize label.
+        m_lblText.Size = TextRenderer.MeasureText(strText, m_lblText.Font, New Size(480, 0), TextFormatFlags.WordBreak)
         Select Case enumIcon
             Case JSMBIcons.Information : m_picIcon.Image = SystemIcons.Information.ToBitmap
             Case JSMBIcons.Question : m_picIcon.Image = SystemIcons.Question.ToBitmap
@@ -606,7 +606,7 @@ Public Class JSMessageBox
                 AddButton("&No", JSMBReturns.jsmbNo)
                 AddButton("&Yes", JSMBReturns.jsmbYes)
         End Select
-        m_pnlButtons.Location = New Point(56, Math.Max(m_lblText.PreferredSize.Height, 32) + 24)
+        m_pnlButtons.Location = New Point(56, Math.Max(m_lblText.Height, 32) + 24)
         Me.ShowDialog()
         Return m_enumReturn
     End Function

@@ -58,7 +58,7 @@ Partial Class frmDefineFieldBoolean
         '
         Me.btnCancel.Location = New System.Drawing.Point(172, 184)
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Size = New System.Drawing.Size(104, 21)
+        Me.btnCancel.Size = New System.Drawing.Size(104, 24)
         Me.btnCancel.TabIndex = 16
         Me.btnCancel.Text = "Cancel"
         Me.ttInteger.SetToolTip(Me.btnCancel, "Exit screen and do not accept changes")
@@ -67,7 +67,7 @@ Partial Class frmDefineFieldBoolean
         '
         Me.btnOk.Location = New System.Drawing.Point(60, 184)
         Me.btnOk.Name = "btnOk"
-        Me.btnOk.Size = New System.Drawing.Size(104, 21)
+        Me.btnOk.Size = New System.Drawing.Size(104, 24)
         Me.btnOk.TabIndex = 15
         Me.btnOk.Text = "Ok"
         Me.ttInteger.SetToolTip(Me.btnOk, "Exit screen and accept changes")
@@ -121,7 +121,7 @@ Partial Class frmDefineFieldBoolean
         '
         Me.btnSpecifySQL.Location = New System.Drawing.Point(116, 44)
         Me.btnSpecifySQL.Name = "btnSpecifySQL"
-        Me.btnSpecifySQL.Size = New System.Drawing.Size(88, 21)
+        Me.btnSpecifySQL.Size = New System.Drawing.Size(88, 24)
         Me.btnSpecifySQL.TabIndex = 29
         Me.btnSpecifySQL.Text = "Specify SQL"
         Me.ttInteger.SetToolTip(Me.btnSpecifySQL, "Exit screen and accept changes")

@@ -84,7 +84,7 @@ Partial Class frmDefineFieldDate
         '
         Me.btnCancel.Location = New System.Drawing.Point(198, 360)
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Size = New System.Drawing.Size(104, 21)
+        Me.btnCancel.Size = New System.Drawing.Size(104, 24)
         Me.btnCancel.TabIndex = 16
         Me.btnCancel.Text = "Cancel"
         Me.ttInteger.SetToolTip(Me.btnCancel, "Exit screen and do not accept changes")
@@ -93,7 +93,7 @@ Partial Class frmDefineFieldDate
         '
         Me.btnOk.Location = New System.Drawing.Point(86, 360)
         Me.btnOk.Name = "btnOk"
-        Me.btnOk.Size = New System.Drawing.Size(104, 21)
+        Me.btnOk.Size = New System.Drawing.Size(104, 24)
         Me.btnOk.TabIndex = 15
         Me.btnOk.Text = "Ok"
         Me.ttInteger.SetToolTip(Me.btnOk, "Exit screen and accept changes")
@@ -153,7 +153,7 @@ Partial Class frmDefineFieldDate
         '
         Me.btnSpecifySQL.Location = New System.Drawing.Point(116, 44)
         Me.btnSpecifySQL.Name = "btnSpecifySQL"
-        Me.btnSpecifySQL.Size = New System.Drawing.Size(88, 21)
+        Me.btnSpecifySQL.Size = New System.Drawing.Size(88, 24)
         Me.btnSpecifySQL.TabIndex = 2
         Me.btnSpecifySQL.Text = "Specify SQL"
         Me.ttInteger.SetToolTip(Me.btnSpecifySQL, "Edit the query")
@@ -295,7 +295,7 @@ Partial Class frmDefineFieldDate
         '
         Me.btnAddWeight.Location = New System.Drawing.Point(264, 166)
         Me.btnAddWeight.Name = "btnAddWeight"
-        Me.btnAddWeight.Size = New System.Drawing.Size(48, 21)
+        Me.btnAddWeight.Size = New System.Drawing.Size(48, 24)
         Me.btnAddWeight.TabIndex = 16
         Me.btnAddWeight.Text = "Add"
         Me.ttInteger.SetToolTip(Me.btnAddWeight, "Add the range to the list")
@@ -304,7 +304,7 @@ Partial Class frmDefineFieldDate
         '
         Me.btnDeleteWeight.Location = New System.Drawing.Point(316, 166)
         Me.btnDeleteWeight.Name = "btnDeleteWeight"
-        Me.btnDeleteWeight.Size = New System.Drawing.Size(48, 21)
+        Me.btnDeleteWeight.Size = New System.Drawing.Size(48, 24)
         Me.btnDeleteWeight.TabIndex = 17
         Me.btnDeleteWeight.Text = "Delete"
         Me.ttInteger.SetToolTip(Me.btnDeleteWeight, "Remove the selected range")

@@ -76,7 +76,7 @@ Partial Class frmDefineFieldString
         '
         Me.btnCancel.Location = New System.Drawing.Point(172, 420)
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Size = New System.Drawing.Size(104, 21)
+        Me.btnCancel.Size = New System.Drawing.Size(104, 24)
         Me.btnCancel.TabIndex = 16
         Me.btnCancel.Text = "Cancel"
         Me.ttInteger.SetToolTip(Me.btnCancel, "Exit screen and do not accept changes")
@@ -85,7 +85,7 @@ Partial Class frmDefineFieldString
         '
         Me.btnOk.Location = New System.Drawing.Point(60, 420)
         Me.btnOk.Name = "btnOk"
-        Me.btnOk.Size = New System.Drawing.Size(104, 21)
+        Me.btnOk.Size = New System.Drawing.Size(104, 24)
         Me.btnOk.TabIndex = 15
         Me.btnOk.Text = "Ok"
         Me.ttInteger.SetToolTip(Me.btnOk, "Exit screen and accept changes")
@@ -145,7 +145,7 @@ Partial Class frmDefineFieldString
         '
         Me.btnSpecifySQL.Location = New System.Drawing.Point(116, 44)
         Me.btnSpecifySQL.Name = "btnSpecifySQL"
-        Me.btnSpecifySQL.Size = New System.Drawing.Size(88, 21)
+        Me.btnSpecifySQL.Size = New System.Drawing.Size(88, 24)
         Me.btnSpecifySQL.TabIndex = 2
         Me.btnSpecifySQL.Text = "Specify SQL"
         Me.ttInteger.SetToolTip(Me.btnSpecifySQL, "Edit the query")
@@ -235,7 +235,7 @@ Partial Class frmDefineFieldString
         '
         Me.btnAddWeight.Location = New System.Drawing.Point(212, 142)
         Me.btnAddWeight.Name = "btnAddWeight"
-        Me.btnAddWeight.Size = New System.Drawing.Size(48, 21)
+        Me.btnAddWeight.Size = New System.Drawing.Size(48, 24)
         Me.btnAddWeight.TabIndex = 11
         Me.btnAddWeight.Text = "Add"
         Me.ttInteger.SetToolTip(Me.btnAddWeight, "Add the string to the list")
@@ -244,7 +244,7 @@ Partial Class frmDefineFieldString
         '
         Me.btnDeleteWeight.Location = New System.Drawing.Point(264, 142)
         Me.btnDeleteWeight.Name = "btnDeleteWeight"
-        Me.btnDeleteWeight.Size = New System.Drawing.Size(48, 21)
+        Me.btnDeleteWeight.Size = New System.Drawing.Size(48, 24)
         Me.btnDeleteWeight.TabIndex = 12
         Me.btnDeleteWeight.Text = "Delete"
         Me.ttInteger.SetToolTip(Me.btnDeleteWeight, "Remove the selected string")

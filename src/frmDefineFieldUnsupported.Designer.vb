@@ -34,7 +34,7 @@ Partial Class frmDefineFieldUnsupported
         '
         Me.btnOk.Location = New System.Drawing.Point(116, 84)
         Me.btnOk.Name = "btnOk"
-        Me.btnOk.Size = New System.Drawing.Size(104, 21)
+        Me.btnOk.Size = New System.Drawing.Size(104, 24)
         Me.btnOk.TabIndex = 0
         Me.btnOk.Text = "Ok"
         '

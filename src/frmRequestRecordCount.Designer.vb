@@ -50,7 +50,7 @@ Partial Class frmRequestRecordCount
         '
         Me.btnOk.Location = New System.Drawing.Point(20, 36)
         Me.btnOk.Name = "btnOk"
-        Me.btnOk.Size = New System.Drawing.Size(104, 21)
+        Me.btnOk.Size = New System.Drawing.Size(104, 24)
         Me.btnOk.TabIndex = 2
         Me.btnOk.Text = "Ok"
         Me.ttRecordCount.SetToolTip(Me.btnOk, "Show the records")
@@ -59,7 +59,7 @@ Partial Class frmRequestRecordCount
         '
         Me.btnCancel.Location = New System.Drawing.Point(132, 36)
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Size = New System.Drawing.Size(104, 21)
+        Me.btnCancel.Size = New System.Drawing.Size(104, 24)
         Me.btnCancel.TabIndex = 3
         Me.btnCancel.Text = "Cancel"
         Me.ttRecordCount.SetToolTip(Me.btnCancel, "Exit screen without showing records")

@@ -52,7 +52,7 @@ Partial Class frmSetTableGenOrder
         '
         Me.btnMoveUp.Location = New System.Drawing.Point(232, 24)
         Me.btnMoveUp.Name = "btnMoveUp"
-        Me.btnMoveUp.Size = New System.Drawing.Size(92, 21)
+        Me.btnMoveUp.Size = New System.Drawing.Size(92, 24)
         Me.btnMoveUp.TabIndex = 2
         Me.btnMoveUp.Text = "Move Up"
         Me.ttGenOrder.SetToolTip(Me.btnMoveUp, "Generate the selected entry earlier")
@@ -61,7 +61,7 @@ Partial Class frmSetTableGenOrder
         '
         Me.btnMoveDown.Location = New System.Drawing.Point(232, 52)
         Me.btnMoveDown.Name = "btnMoveDown"
-        Me.btnMoveDown.Size = New System.Drawing.Size(92, 21)
+        Me.btnMoveDown.Size = New System.Drawing.Size(92, 24)
         Me.btnMoveDown.TabIndex = 3
         Me.btnMoveDown.Text = "Move Down"
         Me.ttGenOrder.SetToolTip(Me.btnMoveDown, "Generate the selected entry later")
@@ -70,7 +70,7 @@ Partial Class frmSetTableGenOrder
         '
         Me.btnOk.Location = New System.Drawing.Point(60, 272)
         Me.btnOk.Name = "btnOk"
-        Me.btnOk.Size = New System.Drawing.Size(104, 21)
+        Me.btnOk.Size = New System.Drawing.Size(104, 24)
         Me.btnOk.TabIndex = 4
         Me.btnOk.Text = "Ok"
         Me.ttGenOrder.SetToolTip(Me.btnOk, "Exit screen and accept changes")
@@ -79,7 +79,7 @@ Partial Class frmSetTableGenOrder
         '
         Me.btnCancel.Location = New System.Drawing.Point(172, 272)
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Size = New System.Drawing.Size(104, 21)
+        Me.btnCancel.Size = New System.Drawing.Size(104, 24)
         Me.btnCancel.TabIndex = 5
         Me.btnCancel.Text = "Cancel"
         Me.ttGenOrder.SetToolTip(Me.btnCancel, "Exit screen and do not accept changes")

@@ -21,20 +21,24 @@ Public Class SharedPiecesTests
     Public Sub MessageBoxAnswersByButtonAndByClosing()
         Dim box As New JSMessageBox
         Dim hasClose As Boolean
+        Dim strLong As String = "Go?" & String.Concat(Enumerable.Repeat(" And then some more words.", 30))
+        Dim intLabelHeight As Integer
         ModalDialogs.Run(
             Sub()
                 Assert.Equal(JSMessageBox.JSMBReturns.jsmbCancel, box.ShowDialog("Build?", "Q", JSMessageBox.JSMBButtonCombos.YesNoCancel, JSMessageBox.JSMBIcons.Question))
                 Assert.Equal(JSMessageBox.JSMBReturns.jsmbNo, box.ShowDialog("Sure?", "Q", JSMessageBox.JSMBButtonCombos.YesNo, JSMessageBox.JSMBIcons.None))
-                Assert.Equal(JSMessageBox.JSMBReturns.jsmbOk, box.ShowDialog("Go?", "Q", JSMessageBox.JSMBButtonCombos.OkCancel, JSMessageBox.JSMBIcons.None))
+                Assert.Equal(JSMessageBox.JSMBReturns.jsmbOk, box.ShowDialog(strLong, "Q", JSMessageBox.JSMBButtonCombos.OkCancel, JSMessageBox.JSMBIcons.None))
             End Sub,
             Sub(frm)
                 Select Case ModalDialogs.MessageText(frm)
                     Case "Build?" : frm.Close()
                     Case "Sure?" : hasClose = frm.ControlBox : ModalDialogs.Click(frm, "No")
-                    Case "Go?" : ModalDialogs.Click(frm, "Ok")
+                    Case strLong : intLabelHeight = frm.Controls.OfType(Of Label)().Single().Height : ModalDialogs.Click(frm, "Ok")
                 End Select
             End Sub)
         Assert.False(hasClose)
+        ' The long text is wrapped onto several lines, all shown.
+        Assert.InRange(intLabelHeight, 3 * box.Font.Height, 1000)
     End Sub
 
     ''' <summary>JSMasterWindow colours the dialog before its Load handler, and the query editor

@@ -16,6 +16,7 @@ Public Class SupportDatabaseTests
             Sub()
                 Dim frm As New frmCreateSupportWiz
                 frm.Show()
+                Assert.True(frm.ClientRectangle.Contains(Ctl(frm, "btnNext").Bounds), "the wizard cuts its buttons off")
                 Ctl(frm, "txtServerName").Text = SqlStandIn.Server
                 Ctl(frm, "txtUserID").Text = SqlStandIn.Login
                 Ctl(frm, "txtPassword").Text = SqlStandIn.Password
