@@ -11,18 +11,19 @@ Public Class JSMasterWindow
         MyBase.SetClientSizeCore(x, y)
     End Sub
 
-    ''' <summary>Once the window has its caption and border, the client size is set again. The
-    ''' form is not scaled from AutoScaleBaseSize: Mono would scale it by its own font's metrics,
-    ''' and scale again the controls that a Resize handler had already laid out to the new size.</summary>
+    ''' <summary>Once the window has its caption and border, the client size is set again, before
+    ''' the form is scaled and loaded.</summary>
     Protected Overrides Sub OnHandleCreated(ByVal e As System.EventArgs)
         MyBase.OnHandleCreated(e)
-        Me.AutoScale = False
         Me.ClientSize = m_szClient
     End Sub
 
-    ''' <summary>The colours are applied before the dialog's own Load handler runs.</summary>
+    ''' <summary>The colours are applied before the dialog's own Load handler runs. Mono has scaled
+    ''' the form from AutoScaleBaseSize by then, and with it once more the controls that a Resize
+    ''' handler had already fitted to the scaled size: they are fitted again.</summary>
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         JSUIControl.ColorScreen(Me)
+        Me.OnResize(EventArgs.Empty)
         MyBase.OnLoad(e)
     End Sub
 End Class
