@@ -242,8 +242,8 @@ Public Class frmConflictReport
             Dim o As Object
             For Each o In objS
                 ' Only the table, the text before the last ".", is compared. Option Compare Text
-                ' makes the match case-insensitive. An empty stack returns False, and so does a handled exception,
-                ' because the function then falls through with its default value.
+                ' makes the match case-insensitive. An empty stack returns False, and so does a
+                ' handled exception, because the function then falls through with its default value.
                 If str = TableOf(o.ToString) Then
                     Return True
                 End If
