@@ -14,8 +14,9 @@ Public NotInheritable Class JSRepSupp
 
     ''' <summary>
     ''' Inserts strText at the current selection, replacing whatever is selected, so it appends only
-    ''' when the caret is at the end. The font restarts from the box's base font on each call, so
-    ''' styles from an earlier call never carry over. The previous color is put back afterwards.
+    ''' when the caret is at the end, and leaves the caret right after it. The font restarts from the
+    ''' box's base font on each call, so styles from an earlier call never carry over. The previous
+    ''' color is put back afterwards.
     ''' </summary>
     Public Shared Sub AddReportLine(ByRef rtb As RichTextBox, _
                                     ByVal strText As String, _
@@ -25,6 +26,7 @@ Public NotInheritable Class JSRepSupp
                                     Optional ByVal bolUnderline As Boolean = False, _
                                     Optional ByVal intFntSize As Integer = 8)
         Dim clrOldColor As Color
+        Dim intStart As Integer, intRest As Integer
         Dim tfe As TFError
 
         Try
@@ -36,7 +38,11 @@ Public NotInheritable Class JSRepSupp
             If bolUnderline Then rtb.SelectionFont = New Font(rtb.SelectionFont, rtb.SelectionFont.Style Or FontStyle.Underline)
             ' Size is applied last so it keeps the style flags combined above.
             rtb.SelectionFont = New Font(rtb.SelectionFont.FontFamily, intFntSize, rtb.SelectionFont.Style)
+            intStart = rtb.SelectionStart
+            intRest = rtb.TextLength - rtb.SelectionLength
             rtb.SelectedText = strText
+            ' Mono's box can leave the caret before a piece that starts a wrapped line.
+            rtb.Select(intStart + rtb.TextLength - intRest, 0)
             rtb.SelectionColor = clrOldColor
         Catch e As Exception
             tfe = New TFError(False)

@@ -174,15 +174,19 @@ Public Class StandInDatabaseTests
 
     ''' <summary>Generation Conflict Check follows a Field Select ("schema.table.field") to its
     ''' table: a lookup into the table the foreign key names is no cycle; two tables selecting
-    ''' from each other are.</summary>
+    ''' from each other are. Each finding reads whole and in order at the report's own width.</summary>
     <Fact>
     Public Sub ConflictCheckReportsOnlyRealCycles()
         MakeDatabase()
         Dim db As New JSDatabase()
         db.Open(SqlStandIn.ConnStr(DBName))
         db.Tables.ItemByName("dbo.Orders").Gen = True
-        CType(db.Tables.ItemByName("dbo.Orders").Fields.ItemByName("CustomerId"), JSField_Integer).SetGenerationInfo(JSField.enumFillTypes.ftFieldSelect, "dbo.Customer.Id")
+        db.SetTableGenOrder({"dbo.Orders", "dbo.Customer"})
+        CType(db.Tables.ItemByName("dbo.Orders").Fields.ItemByName("CustomerId"), JSField_Integer).SetGenerationInfo(JSField.enumFillTypes.ftFieldSelect, "dbo.Customer.Name")
         Dim strLookup As String = ConflictReport(db)
+        Assert.Contains("FK100 - 'dbo.Orders.CustomerId' is dependent on 'dbo.Customer.Id' through a foreign key but 'dbo.Orders' will be generated first.", strLookup)
+        Assert.Contains("'FK101 - 'dbo.Orders.CustomerId' is dependent on 'dbo.Customer.Id' through a foreign key but uses 'dbo.Customer.Name' as it's data source.", strLookup)
+        Assert.EndsWith("Conflict Report Finished", strLookup.TrimEnd())
         CType(db.Tables.ItemByName("dbo.Customer").Fields.ItemByName("Name"), JSField_String).SetGenerationInfo(JSField.enumFillTypes.ftFieldSelect, "dbo.Orders.Note")
         Dim strCycle As String = ConflictReport(db)
         Assert.DoesNotContain("CIRC101", strLookup)
