@@ -155,6 +155,123 @@ Public Class StandInDatabaseTests
         Assert.Equal(7.5, amount.RandomMax)
     End Sub
 
+    ''' <summary>File > Open of a saved profile after the database changed: the discrepancy report
+    ''' names the column added and the one dropped.</summary>
+    <Fact>
+    Public Sub OpenReportsColumnsAddedAndDroppedSinceTheProfile()
+        MakeDatabase()
+        Scalar("Create Table dbo.Visit (Id int Identity(1,1) Primary Key, Place varchar(40) Null, Gone int Null)")
+        Try
+            Dim db As New JSDatabase()
+            db.Open(SqlStandIn.ConnStr(DBName))
+            Dim strProfile As String = IO.Path.Combine(IO.Path.GetTempPath(), "standin-changed.jsprofile")
+            db.WriteProfile(strProfile)
+            JSSettings.AppendMRU(strProfile)
+            Scalar("Alter Table dbo.Visit Add Arrived datetime Null")
+            Scalar("Alter Table dbo.Visit Drop Column Gone")
+            Dim strReport As String = Nothing
+            Dim main As New frmMain
+            ModalDialogs.Run(
+                Sub()
+                    main.Show()
+                    main.mnuOpen.PerformClick()
+                End Sub,
+                Sub(dlg)
+                    If TypeOf dlg Is frmOpenProfile Then
+                        CType(dlg, frmOpenProfile).lstMRU.SelectedItem = strProfile
+                        ModalDialogs.Click(dlg, "Open")
+                    ElseIf TypeOf dlg Is frmDiscrepancyReport Then
+                        strReport = CType(dlg, frmDiscrepancyReport).rtbReport.Text
+                        dlg.Close()
+                    Else
+                        ModalDialogs.Click(dlg, If(dlg.Text = "Discrepancies Detected", "Yes", "Ok"))
+                    End If
+                End Sub)
+            main.Close()
+            Assert.Contains("Field dbo.Visit.Arrived is new in the database", strReport)
+            Assert.Contains("Gone", strReport.Substring(strReport.IndexOf("Removed Database Items")))
+        Finally
+            Scalar("Drop Table dbo.Visit")
+        End Try
+    End Sub
+
+    ''' <summary>The table and procedure panels of the profile window: what is checked and typed
+    ''' there is what the saved profile holds.</summary>
+    <Fact>
+    Public Sub PanelCountsAreSavedInTheProfile()
+        MakeDatabase()
+        Dim db As New JSDatabase()
+        db.Open(SqlStandIn.ConnStr(DBName))
+        Dim strProfile As String = IO.Path.Combine(IO.Path.GetTempPath(), "standin-counts.jsprofile")
+        Dim main As New frmMain
+        ModalDialogs.Run(
+            Sub()
+                Dim view As frmDatabaseView = ShowProfileWindow(main, db, strProfile)
+                view.tvSchema.SelectedNode = FindNode(view.tvSchema.Nodes, "dbo.Customer")
+                view.chkGenRecords.Checked = True
+                view.txtGenRecordsFrom.Text = "3"
+                view.txtGenRecordsTo.Text = "8"
+                view.txtGenerationThreshold.Text = "50"
+                view.tvSchema.SelectedNode = FindNode(view.tvSchema.Nodes, "dbo.AddCustomer")
+                view.chkGenCalls.Checked = True
+                view.txtGenCallsFrom.Text = "2"
+                view.txtGenCallsTo.Text = "4"
+                view.Write()
+            End Sub,
+            Sub(dlg) ModalDialogs.Click(dlg, "Ok"))
+        main.Close()
+        Dim reread As New JSDatabase()
+        reread.ReadProfile(strProfile, SqlStandIn.ConnStr(DBName))
+        Dim customer As JSTable = reread.Tables.ItemByName("dbo.Customer")
+        Assert.Equal({"True", "3", "8", "50"}, {customer.Gen.ToString, customer.MinRecCount, customer.MaxRecCount, customer.WriteRecordsAt})
+        Dim proc As JSStoredProcedure = reread.Procedures.ItemByName("dbo.AddCustomer")
+        Assert.Equal({"True", "2", "4"}, {proc.Gen.ToString, proc.MinRunCount, proc.MaxRunCount})
+    End Sub
+
+    ''' <summary>Closing a profile window with unsaved changes: No leaves the file as it was, Yes
+    ''' writes it.</summary>
+    <Fact>
+    Public Sub ClosingWithUnsavedChangesSavesOnlyOnYes()
+        MakeDatabase()
+        Dim strProfile As String = IO.Path.Combine(IO.Path.GetTempPath(), "standin-closing.jsprofile")
+        Dim db As New JSDatabase()
+        db.Open(SqlStandIn.ConnStr(DBName))
+        db.WriteProfile(strProfile)
+        Dim strSaved As String = IO.File.ReadAllText(strProfile)
+        Dim answers As New Queue(Of String)({"No", "Yes"})
+        Dim main As New frmMain
+        ModalDialogs.Run(
+            Sub()
+                For i As Integer = 1 To 2
+                    db = New JSDatabase()
+                    db.ReadProfile(strProfile, SqlStandIn.ConnStr(DBName))
+                    Dim view As frmDatabaseView = ShowProfileWindow(main, db, strProfile)
+                    view.tvSchema.SelectedNode = FindNode(view.tvSchema.Nodes, "dbo.Orders")
+                    view.chkGenRecords.Checked = True
+                    view.Close()
+                    If i = 1 Then Assert.Equal(strSaved, IO.File.ReadAllText(strProfile))
+                Next
+            End Sub,
+            Sub(dlg) ModalDialogs.Click(dlg, If(dlg.Text.EndsWith("Data Not Saved"), answers.Dequeue(), "Ok")))
+        main.Close()
+        Assert.Empty(answers)
+        Dim reread As New JSDatabase()
+        reread.ReadProfile(strProfile, SqlStandIn.ConnStr(DBName))
+        Assert.True(reread.Tables.ItemByName("dbo.Orders").Gen)
+    End Sub
+
+    ''' <summary>A profile window as File > Open shows it: an MDI child of the main window, with
+    ''' the profile's file name.</summary>
+    Private Shared Function ShowProfileWindow(ByVal main As frmMain, ByVal db As JSDatabase, ByVal strFile As String) As frmDatabaseView
+        main.Show()
+        Dim view As New frmDatabaseView(main)
+        view.MdiParent = main
+        view.AssignDatabase(db)
+        view.CurrentFileName = strFile
+        view.Show()
+        Return view
+    End Function
+
     ''' <summary>View Current Contents: the grid shows the loaded table's columns and rows.</summary>
     <Fact>
     Public Sub DisplayRecordsShowsTheTable()

@@ -44,4 +44,49 @@ Public Class StartTests
         Assert.Equal("Acme", JSSettings.CompanyName)
         Assert.True(mnuRegister.Visible)
     End Sub
+
+    ''' <summary>Setup > Configuration: what is typed and chosen there is written to Config.jsconfig
+    ''' and read back at the next start.</summary>
+    <Fact>
+    Public Sub ConfigurationIsWrittenAndReadBackAtTheNextStart()
+        ProgramFolder.Prepare()
+        Dim strConfig As String = IO.Path.Combine(Application.StartupPath, "Config.jsconfig")
+        Dim strBefore As String = IO.File.ReadAllText(strConfig)
+        Dim strShown As String = Nothing
+        Try
+            For Each bolFirstStart As Boolean In {True, False}
+                Dim frm As New frmMain
+                ModalDialogs.Run(
+                    Sub()
+                        frm.Show()
+                        frm.mnuConfiguration.PerformClick()
+                    End Sub,
+                    Sub(dlg)
+                        Dim cfg = TryCast(dlg, frmConfiguration)
+                        If cfg Is Nothing Then
+                            ModalDialogs.Click(dlg, "Ok")
+                        ElseIf bolFirstStart Then
+                            cfg.txtMRULength.Text = "9"
+                            cfg.txtSPGenUpdateFrequency.Text = "25"
+                            cfg.cboNameGenStyle.SelectedIndex = 3
+                            cfg.chkFilterDTProcs.Checked = False
+                            ModalDialogs.Click(cfg, "Ok")
+                        Else
+                            strShown = cfg.txtMRULength.Text & "|" & cfg.txtSPGenUpdateFrequency.Text & "|" & cfg.cboNameGenStyle.SelectedIndex & "|" & cfg.chkFilterDTProcs.Checked
+                            ModalDialogs.Click(cfg, "Cancel")
+                        End If
+                    End Sub)
+                frm.Close()
+                If bolFirstStart Then
+                    Assert.Contains("&MRULength=9&", IO.File.ReadAllText(strConfig))
+                    ' What the program holds now is forgotten, as when it ends.
+                    JSSettings.MRULength = 5 : JSSettings.SPGenUpdateFrequency = 10 : JSSettings.NameGenStyle = 1 : JSSettings.FilterDTProcs = True
+                End If
+            Next
+            Assert.Equal("9|25|3|False", strShown)
+        Finally
+            IO.File.WriteAllText(strConfig, strBefore)
+            JSSettings.ReadGlobalSettings()
+        End Try
+    End Sub
 End Class
