@@ -78,6 +78,10 @@ Public Class JSDatabase
 
     End Sub
     Public Sub New(ByVal objConn As SqlClient.SQLConnection)
+        Me.New()
+        m_objDBConn = objConn
+        m_strConnectionString = objConn.ConnectionString
+        m_bolOpen = (objConn.State = ConnectionState.Open)
         ReadDatabase()
     End Sub
     '-------------------------------------------------------------
@@ -416,12 +420,14 @@ Public Class JSDatabase
             If Not strCurList Is Nothing Then
                 For i = LBound(strCurList) To UBound(strCurList)
                     bolFound = False
-                    For j = LBound(m_strProcGenOrder) To UBound(m_strProcGenOrder)
-                        If strCurList(i) = m_strProcGenOrder(j) Then
-                            bolFound = True
-                            Exit For
-                        End If
-                    Next
+                    If Not m_strProcGenOrder Is Nothing Then
+                        For j = LBound(m_strProcGenOrder) To UBound(m_strProcGenOrder)
+                            If strCurList(i) = m_strProcGenOrder(j) Then
+                                bolFound = True
+                                Exit For
+                            End If
+                        Next
+                    End If
                     If Not bolFound Then
                         AddToProcGenOrder(strCurList(i))
                     End If
@@ -459,6 +465,7 @@ Public Class JSDatabase
             ' Saving marks the profile unchanged.
             m_bolDataChanged = False
         Catch exc As Exception
+            If Not objFile Is Nothing Then objFile.Close()
             Dim objErr As New TFError(False)
             objErr.HandleError(exc)
         End Try
@@ -482,7 +489,10 @@ Public Class JSDatabase
             Me.Open()
             ' If the connection fails, nothing further is read and BaseFileName keeps its old
             ' value.
-            If Not IsOpen Then Exit Sub
+            If Not IsOpen Then
+                objFile.Close()
+                Exit Sub
+            End If
             m_strBaseFileName = strFilename
             ' The schema is read before the saved table and procedure settings, and ReadDatabase
             ' builds the collections those settings are loaded into.

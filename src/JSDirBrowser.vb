@@ -159,7 +159,9 @@ Public Class JSDirBrowser
                 enode.Tag = "Filled"
             End If
         Catch Ex As Exception
-            Err.Raise(100, "JSDirBrowser", Ex.Message)
+            ' A folder that can't be listed is reported and stays empty, and the tree goes on.
+            Dim tfe As New TFError(False)
+            tfe.HandleError(Ex)
         End Try
     End Sub
 

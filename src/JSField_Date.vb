@@ -239,7 +239,7 @@ Public Class JSField_Date
             ' Bands are written as weight~min~max and joined by "|". The literal "Nothing" marks
             ' that no bands exist, and Read checks for it.
             strLine = strLine & "&RandomWeights="
-            If udtRandomWeights Is Nothing = False Then
+            If udtRandomWeights Is Nothing = False AndAlso udtRandomWeights.Length > 0 Then
                 For i As Integer = LBound(udtRandomWeights) To UBound(udtRandomWeights)
                     strLine = strLine & CDbl(udtRandomWeights(i).dblWeight) & "~" & CDate(udtRandomWeights(i).datMin) & "~" & CDate(udtRandomWeights(i).datMax) & "|"
                 Next
@@ -361,11 +361,19 @@ Public Class JSField_Date
         End Try
     End Function
 
+    ''' <summary>
+    ''' Date text that SQL Server reads the same whatever its date language or the machine's
+    ''' culture, for example 20240315 00:00:00.
+    ''' </summary>
+    Private Shared Function ToSQLDate(ByVal datValue As Date) As String
+        Return datValue.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     Private Function Generate_Random() As String
         Dim strValue As String
 
         Try
-            strValue = JSRandoms.rnd(m_randomStart, m_randomEnd).ToString
+            strValue = ToSQLDate(JSRandoms.rnd(m_randomStart, m_randomEnd))
             Return strValue
 
         Catch e As Exception
@@ -376,7 +384,7 @@ Public Class JSField_Date
     End Function
 
     ''' <summary>
-    ''' Draws a point between 1 and the summed weights, then takes the first band whose running
+    ''' Draws a point between 0 and the summed weights, then takes the first band whose running
     ''' total reaches it. With weights 20, 30, 50 and a point of 35, the running totals are 20 and
     ''' then 50, so the second band is used. If no band is reached, the result is Nothing, which
     ''' Generate writes as Null.
@@ -394,13 +402,13 @@ Public Class JSField_Date
                 dblTotalWeight = dblTotalWeight + udtCurWeight.dblWeight
             Next
 
-            dblRandomPoint = JSRandoms.rnd(1, dblTotalWeight)
+            dblRandomPoint = JSRandoms.rnd(0.0, dblTotalWeight)
 
             For Each udtCurWeight In udtRandomWeights
                 dblRunningWeight = dblRunningWeight + udtCurWeight.dblWeight
                 If dblRunningWeight >= dblRandomPoint Then
                     datRandomValue = JSRandoms.rnd(udtCurWeight.datMin, udtCurWeight.datMax)
-                    Return datRandomValue.ToString
+                    Return ToSQLDate(datRandomValue)
                 End If
             Next
 
@@ -421,22 +429,22 @@ Public Class JSField_Date
         Try
             Select Case m_incrementingUnit
                 Case enumINCREMENTUNITS.incSecond
-                    strValue = DateAdd(DateInterval.Second, m_IncrementingOffset, m_incrementingStart).ToString
+                    strValue = ToSQLDate(DateAdd(DateInterval.Second, m_IncrementingOffset, m_incrementingStart))
                 Case enumINCREMENTUNITS.incMinute
-                    strValue = DateAdd(DateInterval.Minute, m_IncrementingOffset, m_incrementingStart).ToString
+                    strValue = ToSQLDate(DateAdd(DateInterval.Minute, m_IncrementingOffset, m_incrementingStart))
                 Case enumINCREMENTUNITS.incHour
-                    strValue = DateAdd(DateInterval.Hour, m_IncrementingOffset, m_incrementingStart).ToString
+                    strValue = ToSQLDate(DateAdd(DateInterval.Hour, m_IncrementingOffset, m_incrementingStart))
                 Case enumINCREMENTUNITS.incDay
-                    strValue = DateAdd(DateInterval.Day, m_IncrementingOffset, m_incrementingStart).ToString
+                    strValue = ToSQLDate(DateAdd(DateInterval.Day, m_IncrementingOffset, m_incrementingStart))
                 Case enumINCREMENTUNITS.incWeek
                     ' WeekOfYear adds whole weeks, which is 7 days per unit.
-                    strValue = DateAdd(DateInterval.WeekOfYear, m_IncrementingOffset, m_incrementingStart).ToString
+                    strValue = ToSQLDate(DateAdd(DateInterval.WeekOfYear, m_IncrementingOffset, m_incrementingStart))
                 Case enumINCREMENTUNITS.incMonth
                     ' DateAdd keeps month and year steps on a valid day, so Jan 31 plus one month
                     ' gives the last day of February.
-                    strValue = DateAdd(DateInterval.Month, m_IncrementingOffset, m_incrementingStart).ToString
+                    strValue = ToSQLDate(DateAdd(DateInterval.Month, m_IncrementingOffset, m_incrementingStart))
                 Case enumINCREMENTUNITS.incYear
-                    strValue = DateAdd(DateInterval.Year, m_IncrementingOffset, m_incrementingStart).ToString
+                    strValue = ToSQLDate(DateAdd(DateInterval.Year, m_IncrementingOffset, m_incrementingStart))
             End Select
 
             ' Now increment the offset

@@ -382,9 +382,9 @@ Public Class JSField_Float
             For Each udtDetail In udtRandomWeights
                 udtTotalWeight += udtDetail.dblWeight
             Next
-            ' The target lies between 1 and the summed weight, so the weights are relative and
+            ' The target lies between 0 and the summed weight, so the weights are relative and
             ' need not total 100.
-            dblTargetWeight = JSRandoms.rnd(1.0, udtTotalWeight)
+            dblTargetWeight = JSRandoms.rnd(0.0, udtTotalWeight)
 
             ' Cumulative walk. With weights 60 and 40 and a target of 75, the running sums are 60
             ' then 100, so the second band is used. If no band reaches the target, Nothing is

@@ -365,10 +365,10 @@ Public Class JSField_String
             For Each udtTempString In udtStringList
                 dblRunningTot += udtTempString.dblWeight
             Next
-            ' The cutoff falls between 1.0 and the total weight. The entry chosen is the first one
+            ' The cutoff falls between 0.0 and the total weight. The entry chosen is the first one
             ' whose running total reaches the cutoff. With weights 1 and 3, the total is 4, and a
             ' cutoff of 2.5 picks the second entry.
-            dblCutOff = JSRandoms.rnd(1.0, dblRunningTot)
+            dblCutOff = JSRandoms.rnd(0.0, dblRunningTot)
 
             dblRunningTot = 0
             For Each udtTempString In udtStringList

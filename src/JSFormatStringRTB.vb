@@ -519,6 +519,7 @@ Public Class JSFormatStringRTB
             ' like the colouring errors.
             Dim HelpFormToView As New frmPopupHelp(frmPopupHelp.ENUMHelpPages.enumHP_FormattedStringField)
             HelpFormToView.ShowDialog()
+            HelpFormToView.Dispose()
         Catch ex As Exception
             Dim tfe As TFError = New TFError(False)
             tfe.HandleError(ex)

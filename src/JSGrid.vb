@@ -319,8 +319,8 @@ Public Class JSGrid
 
 			oCurrentTextBox = New DataGridTextBoxColumn
 			oCurrentTextBox.MappingName = oColumn.ColumnName
-			' Header text is the column name, not the caption set in AddColumn.
-			oCurrentTextBox.HeaderText = oColumn.ColumnName
+			' Header text is the caption set in AddColumn, which is the column name when unset.
+			oCurrentTextBox.HeaderText = oColumn.Caption
 			objTableStyle.GridColumnStyles.Add(oCurrentTextBox)
 
 		Next
@@ -351,7 +351,7 @@ Public Class JSGrid
 
 						' Get the current row for this column and record 
 						' the width for this data
-						strCurrentCell = Trim(CStr(objRow(objColumnStyle.MappingName())))
+						strCurrentCell = Trim(objRow(objColumnStyle.MappingName()).ToString)
 
 						' Only record it if  this cell is bigger than previous 
 						If strCellData.Length() < strCurrentCell.Length() Then

@@ -332,7 +332,7 @@ Public NotInheritable Class JSSupportDB
             strQuery += vbTab & "NUMERIC_SCALE as Scale, "
             strQuery += vbTab & "IS_NULLABLE as Nullable, "
             ' Idty is 1 for an identity column and 0 otherwise.
-            strQuery += vbTab & "columnproperty(object_id(TABLE_NAME), COLUMN_NAME,'IsIdentity') as Idty, "
+            strQuery += vbTab & "columnproperty(object_id(TABLE_SCHEMA + '.' + TABLE_NAME), COLUMN_NAME,'IsIdentity') as Idty, "
             strQuery += vbTab & "COLUMN_DEFAULT as Def "
             strQuery += "From information_schema.columns "
             If Len(strTableName) > 0 Then
@@ -476,6 +476,8 @@ Public NotInheritable Class JSSupportDB
                     myJSMessageBox.ShowDialog("There was an error opening the support Database.  If this database does not exist, then you will not be able to generate certain types of data.", "Support DB Not Found", JSMessageBox.JSMBButtonCombos.Ok, JSMessageBox.JSMBIcons.None)
                 End If
                 Return False
+            Finally
+                cnSTest.Close()
             End Try
         Catch ex As Exception
             Dim tfe As New TFError(False)
@@ -514,6 +516,8 @@ Public NotInheritable Class JSSupportDB
                     myJSMessageBox.ShowDialog("There was an error opening the support Database.  If this database does not exist, then you will not be able to generate certain types of data.", "Support DB Not Found", JSMessageBox.JSMBButtonCombos.Ok, JSMessageBox.JSMBIcons.None)
                 End If
                 Return False
+            Finally
+                cnSTest.Close()
             End Try
         Catch ex As Exception
             Dim tfe As New TFError(False)

@@ -77,7 +77,7 @@ Public MustInherit Class JSParameter
 
                     Case "decimal" : m_enumSqlDBType = SqlDbType.Decimal
                     Case "float" : m_enumSqlDBType = SqlDbType.Float
-                    Case "numeric" : m_enumSqlDBType = SqlDbType.Real
+                    Case "numeric" : m_enumSqlDBType = SqlDbType.Decimal
                     Case "real" : m_enumSqlDBType = SqlDbType.Real
                     Case "money" : m_enumSqlDBType = SqlDbType.Money
                     Case "smallmoney" : m_enumSqlDBType = SqlDbType.SmallMoney

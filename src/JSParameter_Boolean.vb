@@ -151,6 +151,8 @@ Public Class JSParameter_Boolean
             m_FalseWeight = CInt(JSSettings.ReadSettingFromSettingString(strInput, "FalseWeight", ""))
             SQLGenQuery = JSUtilities.DecodeSetting(JSSettings.ReadSettingFromSettingString(strInput, "SQLGenQuery", ""))
         Catch e As Exception
+            LoadStatus = enumLoadStatus.lsConflict
+            LoadStatusDetails = e.Message
             Dim tmpErr As New TFError(False)
             tmpErr.HandleError(e)
         End Try

@@ -448,7 +448,7 @@ Public Class JSParameter_Date
             ' The weights are relative and need not add to 100. For example, weights 50, 30 and 20
             ' give a total of 100 and running sums of 50, 80 and 100, so a position of 65 selects
             ' the second band.
-            Dim selPosition As Double = JSRandoms.rnd(1.0, weightTotal)
+            Dim selPosition As Double = JSRandoms.rnd(0.0, weightTotal)
             ' Bands are tested in array order, so the first band whose running sum reaches the
             ' position wins.
             For Each drLoop As typRANDOMWEIGHT In udtRandomWeights

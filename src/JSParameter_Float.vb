@@ -346,7 +346,7 @@ Public Class JSParameter_Float
       m_strFieldSelectValue = JSSettings.ReadSettingFromSettingString(strInput, "FieldSelect", "")
 
       strRandomWeights = JSSettings.ReadSettingFromSettingString(strInput, "RandomWeights", "")
-      ' When the profile holds "Nothing", the existing weights are not replaced.
+      ' When the profile holds "Nothing", the parameter has no weights either.
       If strRandomWeights <> "Nothing" Then
         ary = Split(strRandomWeights, "|")
         ' Each entry must hold three "~" separated fields, or the index below raises.
@@ -356,12 +356,16 @@ Public Class JSParameter_Float
           udtRandomWeights(indx).sngMin = CDbl(Split(ary(indx), "~")(1))
           udtRandomWeights(indx).sngMax = CDbl(Split(ary(indx), "~")(2))
         Next indx
+      Else
+        udtRandomWeights = Nothing
       End If
 
       SQLGenQuery = JSUtilities.DecodeSetting(JSSettings.ReadSettingFromSettingString(strInput, "SQLGenQuery", ""))
 
 Err:
     Catch ex As Exception
+      LoadStatus = enumLoadStatus.lsConflict
+      LoadStatusDetails = ex.Message
       Dim objerror As New TFError(False)
       objerror.HandleError(ex)
     End Try
@@ -465,10 +469,10 @@ Err:
       For indx = LBound(udtRandomWeights) To UBound(udtRandomWeights)
         dblMax += udtRandomWeights(indx).dblWeight
       Next indx
-      ' The draw runs from 1 to the sum of all weights, and the first entry whose running total
+      ' The draw runs from 0 to the sum of all weights, and the first entry whose running total
       ' reaches it is chosen. With weights 50, 30 and 20 the total is 100, and a draw of 65 passes
       ' 50 and stops at the second entry (80).
-      dblRand = JSRandoms.rnd(1.0, dblMax)
+      dblRand = JSRandoms.rnd(0.0, dblMax)
       For Each data In udtRandomWeights
         dblCur += data.dblWeight
         If dblCur >= dblRand Then

@@ -167,7 +167,7 @@ Public Class JSParameter_Integer
             strTemp &= "&FieldSelect=" & m_strFieldSelectValue
             strTemp &= "&IncrementingBy=" & CStr(m_incrementingBy)
             strTemp &= "&RandomWeights="
-            If Not udtRandomWeights Is Nothing Then
+            If Not udtRandomWeights Is Nothing AndAlso udtRandomWeights.Length > 0 Then
                 Dim i As Integer
                 For i = LBound(udtRandomWeights) To UBound(udtRandomWeights)
                     ' Each band is written as weight~min~max, and bands are joined by "|". For
@@ -224,6 +224,8 @@ Public Class JSParameter_Integer
             End If
             SQLGenQuery = JSUtilities.DecodeSetting(JSSettings.ReadSettingFromSettingString(strInput, "SQLGenQuery", ""))
         Catch ex As Exception
+            LoadStatus = enumLoadStatus.lsConflict
+            LoadStatusDetails = ex.Message
             Dim objError As New TFError(False)
             objError.HandleError(ex)
         End Try
@@ -276,7 +278,7 @@ Public Class JSParameter_Integer
 
             ' The weights are relative and need not total 100. With weights 30 and 70, the total
             ' is 100. A target of 45 passes 30 and stops at 100, so the second band is used.
-            Dim dblRandWeightTarget As Double = JSRandoms.rnd(1.0R, dblTotalPercent)
+            Dim dblRandWeightTarget As Double = JSRandoms.rnd(0.0R, dblTotalPercent)
             ' Bands are checked in stored order. The first band whose running total reaches the
             ' target wins.
             For Each udtTempRamdomWeight As typRANDOMWEIGHT In udtRandomWeights

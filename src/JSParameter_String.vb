@@ -325,7 +325,7 @@ SkipStringList:
             ' Weights act as cumulative ranges. For weights 30 and 70 the total is 100; a draw of
             ' 45 passes the first entry (running total 30) and picks the second (running total
             ' 100).
-            Dim dblRand As Double = JSRandoms.rnd(1, dblTotalScore)
+            Dim dblRand As Double = JSRandoms.rnd(0.0, dblTotalScore)
             Dim dblCurThreshold As Double
 
             For Each strL As typSTRINGLIST In udtStringList

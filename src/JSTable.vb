@@ -350,9 +350,9 @@ Public Class JSTable
                 Me.Fields.ItemByName(strFKN).Generate(objDBConn)
               Next
 
-              ' With a bail point of 3, a key gets at most 3 regenerations before the run aborts.
-              ' With 0, the first conflict aborts.
-              If lngKey >= i32DupKeyGenBailPoint Then
+              ' With a bail point of 3, a key's values are regenerated and tested up to 3 times
+              ' before the run aborts. With 0, the first conflict aborts.
+              If lngKey > i32DupKeyGenBailPoint Then
                 probDialog = New JSMessageBox
                 probDialog.ShowDialog("The generation has failed because JumpStart was unable to continue generating unique values for constraint '" & oneKey.KeyName & _
                                         "'.  Please either increase the value for Duplicate Key gen Bail Point in the setup or check your generation strategy to make sure it is possible to to generate adequate unique values.", _
@@ -444,13 +444,14 @@ Public Class JSTable
       updateCom.CommandText = strInsertString.ToString()
       updateCom.CommandType = CommandType.Text
       updateCom.ExecuteNonQuery()
-      ' The buffer is reset only after the command succeeds. If it fails, the Catch skips the
-      ' reset and the same text is sent again at the next flush.
+      ' The buffer is reset only after the command succeeds. If it fails, the run is aborted.
       strInsertString.Reset()
 
     Catch ex As Exception
+      m_objMyDB.AbortGen = True
       Dim tferr As New TFError(False)
       tferr.HandleError(ex)
+      UpdateProgress("Generation Aborted with Errors.  See Log for more information.")
     End Try
   End Sub
 

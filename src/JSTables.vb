@@ -16,6 +16,7 @@ Public Class JSTables
 		End Get
 		Set(ByVal Value As JSTable)
 			' The appropriate item is set in the List object.
+			AddHandler Value.GenProgress, AddressOf HandleGenProgress
 			List.Item(index) = Value
 		End Set
 	End Property
@@ -79,6 +80,7 @@ Public Class JSTables
 		' The Insert message is relayed explicitly to the List member
 		' object.
 		Try
+			AddHandler value.GenProgress, AddressOf HandleGenProgress
 			List.Insert(index, value)
 		Catch ex As System.Exception
 			Dim NewError As New TFError(False)
@@ -89,6 +91,7 @@ Public Class JSTables
 	Public Sub Remove(ByVal value As JSTable)
 		' The Remove message is passed to the underlying ArrayList object.
 		Try
+			RemoveHandler value.GenProgress, AddressOf HandleGenProgress
 			List.Remove(value)
 		Catch ex As System.Exception
 			Dim NewError As New TFError(False)

@@ -419,6 +419,8 @@ Public Class JSStoredProcedure
                 ' The type is compared in lower case. TypeName below keeps the text exactly as the
                 ' query returned it.
                 strType = LCase(objTable.Rows(j)("Type").ToString)
+                ' sysname parameters are skipped, as JSTable skips sysname columns.
+                If strType = "sysname" Then Continue For
 
                 If strType = "bit" Then
 

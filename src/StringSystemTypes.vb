@@ -59,7 +59,7 @@ Public Class StringSystemTypes
 						Case "EM" : strResult &= GetOtherName("Name", "EmailAddresses") : i += 2	'Gen Email Addresses
 						Case "DM" : strResult &= GetOtherName("Name", "Domains") : i += 2			'Gen Domains
 						Case "DG"														'Gen Digit
-							If strFormat.Substring(i + 3, 1) = "(" Then
+							If Mid(strFormat, i + 4, 1) = "(" Then
 								' InStr is 1-based, so k is the 1-based position of ")" and k - 1
 								' is its 0-based index. For "%DG(+3)" at i = 0, k = 7. The text
 								' passed on is "(+3)" with the parens included, and i = 6, so the
@@ -75,7 +75,7 @@ Public Class StringSystemTypes
 							End If
 
 						Case "FD"														'Field INDEX =x
-							If strFormat.Substring(i + 3, 1) = "(" Then
+							If Mid(strFormat, i + 4, 1) = "(" Then
 								k = InStr(i + 3, strFormat, ")")
 								If k > 1 Then
 									' The field name sits between the parens. For "%FD(City)" at i
@@ -225,8 +225,8 @@ Public Class StringSystemTypes
 			Dim strGeneratedValue As String
 
 			If reader.Read() Then
-				strGeneratedValue = reader.GetString(0).Trim
-				strSex = reader.GetString(1).Trim
+				strGeneratedValue = reader(0).ToString.Trim
+				strSex = reader(1).ToString.Trim
 			Else
 				strGeneratedValue = ""
 			End If
@@ -309,7 +309,7 @@ Public Class StringSystemTypes
 			Dim strGeneratedValue As String
 
 			If reader.Read() Then
-				strGeneratedValue = reader.GetString(0).Trim
+				strGeneratedValue = reader(0).ToString.Trim
 			Else
 				strGeneratedValue = ""
 			End If
@@ -341,7 +341,7 @@ Public Class StringSystemTypes
 
 	''' <summary>
 	''' Runs the procedure "Get" &amp; strTable and reads column 0 for "Name" or "Code" and column 1
-	''' for "Abbrv". An empty result set yields "". A NULL column throws and also yields "".
+	''' for "Abbrv". An empty result set or a NULL column yields "".
 	''' </summary>
 	Private Function GetOtherName(ByVal strField As String, ByVal strTable As String) As String
 
@@ -365,7 +365,7 @@ Public Class StringSystemTypes
 			Dim strGeneratedValue As String
 
 			If reader.Read() Then
-				strGeneratedValue = reader.GetString(iFieldIndex).Trim
+				strGeneratedValue = reader(iFieldIndex).ToString.Trim
 			Else
 				strGeneratedValue = ""
 			End If

@@ -181,6 +181,8 @@ Public Class TFError
             Return True
         Catch ex As Exception
             Return False
+        Finally
+            EventLog1.Dispose()
         End Try
 
     End Function
@@ -364,7 +366,7 @@ Public NotInheritable Class TFConversions
             Dim lngMilliSec As Long
             lngMilliSec = lngMS
             intHours = JS_CInt(lngMilliSec \ 3600000)
-            If intHours > 0 Then lngMilliSec -= intHours * 3600000
+            If intHours > 0 Then lngMilliSec -= CLng(intHours) * 3600000
             intMinutes = JS_CInt(lngMilliSec \ 60000)
             If intMinutes > 0 Then lngMilliSec -= intMinutes * 60000
             sngSeconds = CSng(lngMilliSec / 1000)

@@ -41,10 +41,9 @@ Public Class frmConfiguration
 
     Private Sub btnOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Try
-            ' SaveInformation handles its own exceptions, so Close still runs when a value fails
+            ' SaveInformation handles its own exceptions; the dialog stays open when a value fails
             ' to convert.
-            Call SaveInformation()
-            Me.Close()
+            If SaveInformation() Then Me.Close()
         Catch exc As Exception
             Dim TFE As New TFError(False)
             Call TFE.HandleError(exc)
@@ -60,8 +59,7 @@ Public Class frmConfiguration
                 JSMB = New JSMessageBox
                 Select Case JSMB.ShowDialog("Information has changed.  Save before exiting?", "Save Configuration", JSMessageBox.JSMBButtonCombos.YesNoCancel, JSMessageBox.JSMBIcons.Question)
                     Case JSMessageBox.JSMBReturns.jsmbYes
-                        Call SaveInformation()
-                        Me.Close()
+                        If SaveInformation() Then Me.Close()
                     Case JSMessageBox.JSMBReturns.jsmbNo
                         Me.Close()
                     ' Cancel or Abort leaves the dialog open with the edits kept.
@@ -140,6 +138,7 @@ Public Class frmConfiguration
         Try
             Dim frmHelp As New frmPopupHelp(frmPopupHelp.ENUMHelpPages.enumHP_ConfigurationScreen)
             frmHelp.ShowDialog()
+            frmHelp.Dispose()
         Catch exc As Exception
             Dim TFE As New TFError(False)
             Call TFE.HandleError(exc)
@@ -151,6 +150,7 @@ Public Class frmConfiguration
         Try
             Dim frmHelp As New frmPopupHelp(frmPopupHelp.ENUMHelpPages.enumHP_ConfigurationScreen)
             frmHelp.ShowDialog()
+            frmHelp.Dispose()
         Catch exc As Exception
             Dim TFE As New TFError(False)
             Call TFE.HandleError(exc)
@@ -178,12 +178,13 @@ Public Class frmConfiguration
         End Try
     End Sub
 
-    Private Sub SaveInformation()
+    ''' <summary>Returns True once the settings are written.</summary>
+    Private Function SaveInformation() As Boolean
         Try
             JSSettings.DefaultDirectory = Me.txtDefaultDirectory.Text
             ' CLng throws on empty or non-numeric text, which skips the rest including the write;
-            ' fields assigned above remain changed in JSSettings. It rounds halves to even, so
-            ' "12.5" saves 12 and "13.5" saves 14.
+            ' the Catch reads the file back, so fields assigned above return to their saved
+            ' values. It rounds halves to even, so "12.5" saves 12 and "13.5" saves 14.
             JSSettings.ForceInsertStringWrite = CLng(Me.txtForceInsertStringWrite.Text)
             JSSettings.TableGenUpdateFrequency = CLng(Me.txtTableGenUpdateFrequency.Text)
             JSSettings.SPGenUpdateFrequency = CLng(Me.txtSPGenUpdateFrequency.Text)
@@ -195,11 +196,13 @@ Public Class frmConfiguration
             JSSettings.ExpandFormatsInReport = Me.chkExpandFormatsInReport.Checked
             ' Settings are written only after every field converts.
             JSSettings.WriteGlobalSettings()
+            Return True
         Catch exc As Exception
+            JSSettings.ReadGlobalSettings()
             Dim TFE As New TFError(False)
             Call TFE.HandleError(exc)
         End Try
-    End Sub
+    End Function
 #End Region
 
 End Class

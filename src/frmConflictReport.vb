@@ -181,13 +181,14 @@ Public Class frmConflictReport
                         objS.Pop()
                         bolCircRefFound = True
                         ' Leaving here skips the Pop at the end of the loop, so this field's entry
-                        ' stays on the stack. That causes no harm only because bolCircRefFound
-                        ' stops all further calls and the caller discards the stack.
+                        ' stays on the stack. That causes no harm because bolCircRefFound makes
+                        ' every caller leave too, and the stack is discarded.
                         Exit Sub
 
                     Else
                         'If it isn't then Recurse on the foreign key table (ie dependant table)
                         CheckDependencies(objS, fd.ForeignKeyTable)
+                        If bolCircRefFound Then Exit Sub
 
                     End If
 
@@ -209,6 +210,7 @@ Public Class frmConflictReport
                     Else
                         'If it isn't then Recurse on the foreign key table (ie dependant table)
                         CheckDependencies(objS, TableOf(fd.FieldSelectValue))
+                        If bolCircRefFound Then Exit Sub
 
                     End If
 

@@ -24,7 +24,7 @@ Public Class frmConnection
 
     Private Sub btnOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpen.Click
         Try
-            strConnStr = strConnStr & "Data Source=" & Me.txtServerName.Text & ";"
+            strConnStr = "Data Source=" & Me.txtServerName.Text & ";"
 
             strConnStr = strConnStr & "Initial Catalog=" & Me.cboDatabase.Text & ";"
 

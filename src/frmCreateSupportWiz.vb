@@ -228,6 +228,7 @@ Public Class frmCreateSupportWiz
                 ' the structure step instead of closing the wizard.
                 Return True
             Catch ex As Exception
+                jdb.Close()
             End Try
 
             JSUtilities.NotBusy(Me)
@@ -418,6 +419,7 @@ Public Class frmCreateSupportWiz
             Me.ProcessShortFile(Application.StartupPath & "\SupportInit\LoadDomain.sql", jdb)
             lstPopulationSteps.SetItemChecked(9, True)
             System.Windows.Forms.Application.DoEvents()
+            jdb.Close()
 
             JSUtilities.NotBusy(Me)
             btnNext.Enabled = True
@@ -486,6 +488,7 @@ Public Class frmCreateSupportWiz
             Me.ProcessFile(Application.StartupPath & "\SupportInit\Procs.sql", jdb)
             lstCreateStructureSteps.SetItemChecked(1, True)
             System.Windows.Forms.Application.DoEvents()
+            jdb.Close()
 
             JSUtilities.NotBusy(Me)
             btnNext.Enabled = True
@@ -517,7 +520,7 @@ Public Class frmCreateSupportWiz
                 Dim strLine As String = Trim(sReader.ReadLine())
                 ' process line
 
-                If Mid(UCase(strLine), 1, 2) <> "GO" Then
+                If UCase(strLine) <> "GO" Then
                     strBuff.Add(strLine & vbCrLf)
                 Else
                     strCmd = Trim(strBuff.ToString)
@@ -545,6 +548,7 @@ Public Class frmCreateSupportWiz
             sFile = Nothing
 
         Catch ex As Exception
+            If Not sReader Is Nothing Then sReader.Close()
             Dim msgbBox As New JSMessageBox
             ' strCmd holds the last batch attempted, and intCount holds the batches that ran
             ' before it, which locates the failing statement in the script.
@@ -626,6 +630,7 @@ Public Class frmCreateSupportWiz
             sFile = Nothing
 
         Catch ex As Exception
+            If Not sReader Is Nothing Then sReader.Close()
             Dim errError As New TFError(False)
             errError.HandleError(ex)
         End Try

@@ -306,7 +306,8 @@ Public Class frmDatabaseView
 			Dim thelProc As JSStoredProcedure = objJSDB.Procedures.ItemByName(strProcName)
 			chkGenCalls.Checked = thelProc.Gen
 			' Unlike the table panel, the call counts are blanked while the procedure is not set
-			' to generate.
+			' to generate. The flag keeps their TextChanged handlers from writing the blanks back.
+			m_bolAutoFill = True
 			If chkGenCalls.Checked Then
 				txtGenCallsFrom.Text = thelProc.MinRunCount
 				txtGenCallsTo.Text = thelProc.MaxRunCount
@@ -318,6 +319,7 @@ Public Class frmDatabaseView
 				txtGenCallsFrom.Enabled = False
 				txtGenCallsTo.Enabled = False
 			End If
+			m_bolAutoFill = False
 
 			thelProc = Nothing
 		Catch e As Exception

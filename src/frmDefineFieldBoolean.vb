@@ -191,6 +191,7 @@ Public Class frmDefineFieldBoolean
             txtSQL.Text = frmTmp.SQLText
         End If
         frmTmp.Close()
+        frmTmp.Dispose()
     End Sub
 
 End Class

@@ -23,7 +23,10 @@ Public Class StandInDatabaseTests
                     "OrderDate datetime Not Null Default (getdate()), Amount decimal(10,2) Null, Active bit Not Null Default ((1)), Note text Null, " &
                     "Qty int Null, Paid bit Null)",
                 "exec sp_addextendedproperty 'MS_Description', 'When the order was placed', 'user', 'dbo', 'table', 'Orders', 'column', 'OrderDate'",
-                "Create Procedure dbo.AddCustomer @Name varchar(40), @Email nvarchar(60) = null As Insert Into dbo.Customer(Name, Email) Values (@Name, @Email)"}
+                "Create Procedure dbo.AddCustomer @Name varchar(40), @Email nvarchar(60) = null As Insert Into dbo.Customer(Name, Email) Values (@Name, @Email)",
+                "Create Procedure dbo.SetRate @Rate numeric(10,4) As Select @Rate",
+                "Create Schema sales",
+                "Create Table sales.Region (Id int Identity(1,1) Primary Key, Name varchar(20) Null)"}
                 Call New SqlCommand(strSQL, cn).ExecuteNonQuery()
             Next
         End Using
@@ -44,7 +47,8 @@ Public Class StandInDatabaseTests
         db.Open(SqlStandIn.ConnStr(DBName))
         Assert.True(db.IsOpen)
         Assert.Equal(DBName, db.DBName)
-        Assert.Equal({"dbo.Customer", "dbo.Orders"}, db.GetTableGenOrder())
+        Assert.Equal({"dbo.Customer", "dbo.Orders", "sales.Region"}, db.GetTableGenOrder())
+        Assert.True(db.Tables.ItemByName("sales.Region").Fields.ItemByName("Id").Identity)
         Dim customer As JSTable = db.Tables.ItemByName("dbo.Customer")
         Dim orders As JSTable = db.Tables.ItemByName("dbo.Orders")
         Assert.True(customer.Fields.ItemByName("Id").Identity)
@@ -64,6 +68,16 @@ Public Class StandInDatabaseTests
         Assert.IsType(Of JSParameter_String)(proc.Parameters.ItemByName("@Name"))
         Assert.Equal(40, CType(proc.Parameters.ItemByName("@Name"), JSParameter_String).MaxLength)
         Assert.Equal(2, proc.Parameters.ItemByName("@Email").Ordinal)
+        Dim setRate As JSStoredProcedure = db.Procedures.ItemByName("dbo.SetRate")
+        Assert.Equal(Data.SqlDbType.Decimal, setRate.Parameters.ItemByName("@Rate").SQLDbType)
+        db.SetProcGenOrder({"dbo.Gone"})
+        Assert.Equal({"dbo.AddCustomer", "dbo.SetRate"}, db.GetProcGenOrder())
+        Using cn As New SqlConnection(SqlStandIn.ConnStr(DBName))
+            cn.Open()
+            Dim fromConn As New JSDatabase(cn)
+            Assert.True(fromConn.IsOpen)
+            Assert.Equal(3, fromConn.Tables.Count)
+        End Using
     End Sub
 
     <Fact>
@@ -103,6 +117,12 @@ Public Class StandInDatabaseTests
         Assert.Equal(3, CInt(Scalar("Select Count(*) From dbo.Orders o Join dbo.Customer c On c.Id = o.CustomerId Where o.OrderDate > '2000-01-01' And o.Active = 1 " &
             "And o.Amount Is Null And o.Qty Is Null And o.Paid Is Null")))
         Assert.Contains(colMessages, Function(s) s.StartsWith("The evaluation version"))
+        ' An insert the server refuses (no such customer) stops the run as failed.
+        customer.Gen = False : proc.Gen = False
+        CType(orders.Fields.ItemByName("CustomerId"), JSField_Integer).SetGenerationInfo(JSField.enumFillTypes.ftPureRandom, 900000, 900001)
+        ModalDialogs.Run(Sub() db.Generate(), Sub(frm) ModalDialogs.Click(frm, If(frm.Text = "Support Database Missing", "No", "Ok")))
+        Assert.True(db.AbortGen)
+        Assert.Equal(3, CInt(Scalar("Select Count(*) From dbo.Orders")))
     End Sub
 
     ''' <summary>The profile window of a database on the stand-in: a field defined through its form
@@ -113,6 +133,8 @@ Public Class StandInDatabaseTests
         Dim db As New JSDatabase()
         db.Open(SqlStandIn.ConnStr(DBName))
         Dim strProfile As String = IO.Path.Combine(IO.Path.GetTempPath(), "standin-test.jsprofile")
+        Dim strCancelled As String = IO.Path.Combine(IO.Path.GetTempPath(), "standin-cancelled.jsprofile")
+        IO.File.Delete(strCancelled)
         Dim strCaption As String = ""
         Dim main As New frmMain
         ModalDialogs.Run(
@@ -125,6 +147,10 @@ Public Class StandInDatabaseTests
                 view.tvSchema.SelectedNode = FindNode(view.tvSchema.Nodes, "Amount")
                 view.btnDefineField.PerformClick()
                 view.SetTableGenOrder()
+                ' Save and Save As, cancelled after an earlier save left a name in the dialog.
+                main.dlgSave.FileName = strCancelled
+                main.mnuSave.PerformClick()
+                main.mnuSaveAs.PerformClick()
                 view.Write(strProfile)
             End Sub,
             Sub(dlg)
@@ -142,13 +168,15 @@ Public Class StandInDatabaseTests
                     frm.btnOk.PerformClick()
                 Else
                     ModalDialogs.Click(dlg, "Ok")
+                    ModalDialogs.Click(dlg, "Cancel")
                 End If
             End Sub)
         main.Close()
+        Assert.False(IO.File.Exists(strCancelled))
         Assert.EndsWith(" - dbo.Orders", strCaption)
         Dim reread As New JSDatabase()
         reread.ReadProfile(strProfile, SqlStandIn.ConnStr(DBName))
-        Assert.Equal({"dbo.Orders", "dbo.Customer"}, reread.GetTableGenOrder())
+        Assert.Equal({"dbo.Orders", "dbo.Customer", "sales.Region"}, reread.GetTableGenOrder())
         Dim amount = CType(reread.Tables.ItemByName("dbo.Orders").Fields.ItemByName("Amount"), JSField_Float)
         Assert.Equal(JSField.enumFillTypes.ftPureRandom, amount.GenType)
         Assert.Equal(2, amount.LoadStatus)
@@ -203,6 +231,8 @@ Public Class StandInDatabaseTests
         Dim db As New JSDatabase()
         db.Open(SqlStandIn.ConnStr(DBName))
         Dim strProfile As String = IO.Path.Combine(IO.Path.GetTempPath(), "standin-counts.jsprofile")
+        db.Procedures.ItemByName("dbo.SetRate").MinRunCount = "1"
+        db.Procedures.ItemByName("dbo.SetRate").MaxRunCount = "5"
         Dim main As New frmMain
         ModalDialogs.Run(
             Sub()
@@ -216,6 +246,7 @@ Public Class StandInDatabaseTests
                 view.chkGenCalls.Checked = True
                 view.txtGenCallsFrom.Text = "2"
                 view.txtGenCallsTo.Text = "4"
+                view.tvSchema.SelectedNode = FindNode(view.tvSchema.Nodes, "dbo.SetRate")
                 view.Write()
             End Sub,
             Sub(dlg) ModalDialogs.Click(dlg, "Ok"))
@@ -226,6 +257,8 @@ Public Class StandInDatabaseTests
         Assert.Equal({"True", "3", "8", "50"}, {customer.Gen.ToString, customer.MinRecCount, customer.MaxRecCount, customer.WriteRecordsAt})
         Dim proc As JSStoredProcedure = reread.Procedures.ItemByName("dbo.AddCustomer")
         Assert.Equal({"True", "2", "4"}, {proc.Gen.ToString, proc.MinRunCount, proc.MaxRunCount})
+        Dim setRate As JSStoredProcedure = reread.Procedures.ItemByName("dbo.SetRate")
+        Assert.Equal({"False", "1", "5"}, {setRate.Gen.ToString, setRate.MinRunCount, setRate.MaxRunCount})
     End Sub
 
     ''' <summary>Closing a profile window with unsaved changes: No leaves the file as it was, Yes
@@ -310,6 +343,9 @@ Public Class StandInDatabaseTests
         Assert.Contains("CIRC101", strCycle)
         Assert.Contains("is dependent on table dbo.Customer", strCycle)
         Assert.Contains("is dependent on table dbo.Orders", strCycle)
+        ' The cycle is found below Customer.Name; Customer.Email, further on, is not walked.
+        CType(db.Tables.ItemByName("dbo.Customer").Fields.ItemByName("Email"), JSField_String).SetGenerationInfo(JSField.enumFillTypes.ftFieldSelect, "dbo.Customer.Name")
+        Assert.Equal(1, Split(ConflictReport(db), "CIRC101").Length - 1)
     End Sub
 
     Private Shared Function ConflictReport(ByVal db As JSDatabase) As String

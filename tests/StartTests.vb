@@ -70,6 +70,14 @@ Public Class StartTests
                             cfg.txtSPGenUpdateFrequency.Text = "25"
                             cfg.cboNameGenStyle.SelectedIndex = 3
                             cfg.chkFilterDTProcs.Checked = False
+                            ' A value that is no number keeps the dialog open and the settings as
+                            ' they were.
+                            Dim strBailPoint As String = cfg.txtDupKeyGenBailPoint.Text
+                            Dim lngMRULength As Long = JSSettings.MRULength
+                            cfg.txtDupKeyGenBailPoint.Text = "x"
+                            ModalDialogs.Click(cfg, "Ok")
+                            Assert.True(cfg.Visible AndAlso JSSettings.MRULength = lngMRULength, "a refused value closed the dialog or kept its neighbours")
+                            cfg.txtDupKeyGenBailPoint.Text = strBailPoint
                             ModalDialogs.Click(cfg, "Ok")
                         Else
                             strShown = cfg.txtMRULength.Text & "|" & cfg.txtSPGenUpdateFrequency.Text & "|" & cfg.cboNameGenStyle.SelectedIndex & "|" & cfg.chkFilterDTProcs.Checked
