@@ -316,7 +316,7 @@ Public NotInheritable Class JSSettings
             m_intNameGenStyle = TFConversions.JS_CInt(ReadSettingFromSettingString(strLine, "NameGenStyle", "1"))
             m_strServerName = ReadSettingFromSettingString(strLine, "ServerName", "")
             m_strUserID = ReadSettingFromSettingString(strLine, "UserID", "")
-            m_strPassword = ReadSettingFromSettingString(strLine, "Password", "")
+            m_strPassword = UnprotectPassword(ReadSettingFromSettingString(strLine, "Password", ""))
             m_strSupportDBName = ReadSettingFromSettingString(strLine, "SupportDBName", "")
             m_bolWindowsAuth = TFConversions.JS_CBool(ReadSettingFromSettingString(strLine, "WindowsAuth", "False"))
             m_bolFilterDTProcs = TFConversions.JS_CBool(ReadSettingFromSettingString(strLine, "FilterDTProcs", "True"))
@@ -326,6 +326,29 @@ Public NotInheritable Class JSSettings
             tfe.HandleError(e)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The password as Config.jsconfig holds it: protected for the current user (DPAPI), in
+    ''' Base64 with EncodeSetting's escapes, so that its '=' stays in the value.
+    ''' </summary>
+    Private Shared Function ProtectPassword(ByVal strPassword As String) As String
+        If strPassword = "" Then Return ""
+        Return JSUtilities.EncodeSetting(Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect( _
+            System.Text.Encoding.UTF8.GetBytes(strPassword), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser)))
+    End Function
+
+    ''' <summary>
+    ''' Undoes ProtectPassword. A value that is not protected, as in a file written before the
+    ''' password was, is the password itself.
+    ''' </summary>
+    Private Shared Function UnprotectPassword(ByVal strValue As String) As String
+        Try
+            Return System.Text.Encoding.UTF8.GetString(System.Security.Cryptography.ProtectedData.Unprotect( _
+                Convert.FromBase64String(JSUtilities.DecodeSetting(strValue)), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+        Catch e As Exception
+            Return strValue
+        End Try
+    End Function
 
     ''' <summary>
     ''' Overwrites the whole file. Pair order does not matter for reading, since lookup is by name.
@@ -345,7 +368,7 @@ Public NotInheritable Class JSSettings
             SW.Write("NameGenStyle=" & m_intNameGenStyle & "&")
             SW.Write("ServerName=" & m_strServerName & "&")
             SW.Write("UserID=" & m_strUserID & "&")
-            SW.Write("Password=" & m_strPassword & "&")
+            SW.Write("Password=" & ProtectPassword(m_strPassword) & "&")
             SW.Write("SupportDBName=" & m_strSupportDBName & "&")
             ' Booleans are written as True or False, the same form as the defaults
             ' ReadGlobalSettings passes in.

@@ -53,6 +53,11 @@ Public Class SupportDatabaseTests
         Assert.Equal(1, colMessages.Count)
         Assert.Contains("try and create it", colMessages(0))
         Assert.Equal(DBName, JSSettings.SupportDBName)
+        ' The password is kept protected in Config.jsconfig and read back at the next start.
+        Assert.DoesNotContain("Password=" & SqlStandIn.Password & "&", IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "Config.jsconfig")))
+        JSSettings.Password = ""
+        JSSettings.ReadGlobalSettings()
+        Assert.Equal(SqlStandIn.Password, JSSettings.Password)
         Assert.True(JSSupportDB.TestSupportDatabaseStructure(True))
         Assert.True(JSSupportDB.IsOpen)
         Assert.Equal(50, Column("Select Abbrv From StateNames").Distinct.Count)
