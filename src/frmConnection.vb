@@ -95,7 +95,7 @@ Public Class frmConnection
             End If
 
             ' Get a list of databases
-            cmdDB = New SqlDataAdapter("select catalog_name from Information_Schema.Schemata Order by Catalog_name", strConnStr)
+            cmdDB = New SqlDataAdapter("select name from master..sysdatabases Order by name", strConnStr)
             tblDB = New DataTable()
             cmdDB.Fill(tblDB)
 
@@ -105,7 +105,7 @@ Public Class frmConnection
 
             ' Build the database combo box
             For B = 1 To tblDB.Rows.Count
-                ' B counts from 1, so rows are read at B - 1; column 0 is catalog_name.
+                ' B counts from 1, so rows are read at B - 1; column 0 is the database name.
                 Me.cboDatabase.Items.Add(tblDB.Rows(B - 1)(0).ToString)
             Next
 

@@ -306,7 +306,7 @@ Public Class frmCreateSupportWiz
                 strCurrentSelection = cboSupportDBName.SelectedItem.ToString
             End If
 
-            Dim sdaClientAdapter As New System.Data.SqlClient.SqlDataAdapter("select catalog_name from Information_Schema.Schemata Order by Catalog_name", strConnectionString)
+            Dim sdaClientAdapter As New System.Data.SqlClient.SqlDataAdapter("select name from master..sysdatabases Order by name", strConnectionString)
             Dim dtClientTable As New DataTable
 
             Try

@@ -79,5 +79,12 @@ Public Class SupportDatabaseTests
         Assert.Matches("^[a-z]+\.[a-z]+@", strParts(3))
         Assert.Contains(strParts(3).Split("@"c)(1), Column("Select Name From Domains"))
         Assert.Contains(strParts(4), Column("Select Name From FirstNames"))
+        ' A NULL in the looked-up column gives "", and the lookups after it still run.
+        Column("Alter Table dbo.RoadTypes Alter Column Abbrv VarChar(10) Null")
+        Column("Update dbo.RoadTypes Set Abbrv = Null")
+        ModalDialogs.Run(Sub() strParts = New StringSystemTypes(Nothing).ExpandFormatString("%SA|%CY", Nothing).Split("|"c),
+                         Sub(dlg) ModalDialogs.Click(dlg, "Ok"))
+        Assert.Equal("", strParts(0))
+        Assert.Contains(strParts(1), Column("Select Name From CityNames"))
     End Sub
 End Class

@@ -26,7 +26,7 @@ CREATE TABLE IF NOT EXISTS jsx.xprops (name jsx.citext, l0type jsx.citext, l0nam
 
 DROP VIEW IF EXISTS jsx.is_tables, jsx.is_columns, jsx.is_key_column_usage, jsx.is_referential_constraints,
   jsx.is_routines, jsx.is_parameters, jsx.is_schemata, jsx.sysobjects, jsx.syscolumns, jsx.sysforeignkeys,
-  jsx.sysusers, jsx.cols, jsx.rels CASCADE;
+  jsx.sysusers, jsx.sysdatabases, jsx.cols, jsx.rels CASCADE;
 DROP OPERATOR IF EXISTS jsx.+ (text, text);
 DROP OPERATOR IF EXISTS jsx.= (boolean, integer);
 DROP OPERATOR IF EXISTS jsx.<> (boolean, integer);
@@ -167,6 +167,10 @@ CREATE VIEW jsx.is_schemata AS
 SELECT (CASE datname WHEN 'postgres' THEN 'master' ELSE datname END)::jsx.citext AS catalog_name,
        'dbo'::jsx.citext AS schema_name, 'dbo'::jsx.citext AS schema_owner
 FROM pg_database WHERE NOT datistemplate;
+-- master..sysdatabases: every database, one row each.
+CREATE VIEW jsx.sysdatabases AS
+SELECT (CASE datname WHEN 'postgres' THEN 'master' ELSE datname END)::jsx.citext AS name, oid::int AS dbid
+FROM pg_database WHERE NOT datistemplate;
 
 CREATE VIEW jsx.sysobjects AS
 SELECT relid::int AS id, tab AS name, nspid::int AS uid, (CASE relkind WHEN 'v' THEN 'V ' ELSE 'U ' END)::varchar AS xtype,
@@ -225,4 +229,4 @@ END $$;
 -- date + n adds n days, as in T-SQL
 CREATE OPERATOR jsx.+ (leftarg = timestamp, rightarg = float8, function = jsx.tsaddint);
 CREATE OPERATOR jsx.- (leftarg = timestamp, rightarg = float8, function = jsx.tssubint);
-COMMENT ON SCHEMA jsx IS 'jsx 5';
+COMMENT ON SCHEMA jsx IS 'jsx 6';

@@ -217,6 +217,8 @@ Public Module Sql
                     o = lw
                     If t.K = "q"c Then
                         o = Quote(lw)
+                    ElseIf nx.T = "." AndAlso i + 2 < b AndAlso s(i + 2).T = "." Then
+                        i += 3 : Continue While ' db..name: the catalog views list every database alike
                     ElseIf lw = "information_schema" AndAlso nx.T = "." AndAlso i + 2 < b Then
                         o = "jsx.is_" & s(i + 2).L : i += 2
                     ElseIf lw = "top" AndAlso (prev = "select" OrElse prev = "distinct") Then
