@@ -294,7 +294,7 @@ Public Class JSParameter_Float
       ' CDbl, which also uses the current culture.
       strOut = strOut + "&RandomMax=" & m_randomMax
       strOut = strOut + "&IncrementingStart=" & m_incrementingStart
-      strOut = strOut + "&FieldSelect=" & m_strFieldSelectValue
+      strOut = strOut + "&FieldSelect=" & JSUtilities.EncodeSetting(m_strFieldSelectValue)
       strOut = strOut + "&IncrementingBy=" & m_incrementingBy
       strOut = strOut + "&RandomWeights="
       If Not udtRandomWeights Is Nothing Then
@@ -343,7 +343,7 @@ Public Class JSParameter_Float
       m_randomMax = CDbl(JSSettings.ReadSettingFromSettingString(strInput, "RandomMax", ""))
       m_incrementingStart = CDbl(JSSettings.ReadSettingFromSettingString(strInput, "IncrementingStart", ""))
       m_incrementingBy = CDbl(JSSettings.ReadSettingFromSettingString(strInput, "IncrementingBy", ""))
-      m_strFieldSelectValue = JSSettings.ReadSettingFromSettingString(strInput, "FieldSelect", "")
+      m_strFieldSelectValue = JSUtilities.DecodeSetting(JSSettings.ReadSettingFromSettingString(strInput, "FieldSelect", ""))
 
       strRandomWeights = JSSettings.ReadSettingFromSettingString(strInput, "RandomWeights", "")
       ' When the profile holds "Nothing", the parameter has no weights either.

@@ -53,7 +53,12 @@ Public Class frmDisplayRecords
             myDA = New SqlDataAdapter("Select Top " & CStr(m_intTopRecs) & " * From " & m_strTable, myConnection)
         End If
 
-        myDA.Fill(myDataSet)
+        ' A failed query still releases the connection.
+        Try
+            myDA.Fill(myDataSet)
+        Finally
+            myConnection.Close()
+        End Try
         ' Hides the blank new-row line, so the grid only shows existing rows.
         myDataSet.DefaultView.AllowNew = False
         grdDisplay.DataTable = myDataSet
