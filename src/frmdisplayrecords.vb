@@ -66,7 +66,6 @@ Public Class frmDisplayRecords
         grdDisplay.AutoFitDataGrid()
 
         'Finished
-        myConnection.Close()
         m_bolTableLoaded = True
 
     End Sub

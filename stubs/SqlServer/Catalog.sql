@@ -162,12 +162,7 @@ SELECT current_database()::jsx.citext AS specific_catalog, sch::jsx.citext AS sp
        sstype::varchar AS data_type, f.len AS character_maximum_length, f.prec AS numeric_precision, f.scale AS numeric_scale
 FROM jsx.params p, jsx.facets(sstype, a1, a2) f;
 
--- SQL Server 2000 lists every database here, one row each; master is the maintenance database.
-CREATE VIEW jsx.is_schemata AS
-SELECT (CASE datname WHEN 'postgres' THEN 'master' ELSE datname END)::jsx.citext AS catalog_name,
-       'dbo'::jsx.citext AS schema_name, 'dbo'::jsx.citext AS schema_owner
-FROM pg_database WHERE NOT datistemplate;
--- master..sysdatabases: every database, one row each.
+-- master..sysdatabases: every database, one row each; master is the maintenance database.
 CREATE VIEW jsx.sysdatabases AS
 SELECT (CASE datname WHEN 'postgres' THEN 'master' ELSE datname END)::jsx.citext AS name, oid::int AS dbid
 FROM pg_database WHERE NOT datistemplate;
