@@ -35,7 +35,7 @@ Public MustInherit Class JSField
     Friend m_objMyTable As JSTable 'access from anyone in our namespace
     Protected m_strFieldSelectValue As String
     Protected m_strLookUpClass As JSLookupValues
-    Private m_LoadStatus As Integer = 1
+    Private m_LoadStatus As Integer = enumLoadStatus.lsNotRead
     Private m_LoadStatusDetails As String = ""
     Protected m_intGenType As enumFillTypes = enumFillTypes.ftDefault
     Protected m_strSQLGenQuery As String 'query used in type 6
@@ -164,15 +164,15 @@ Public MustInherit Class JSField
     End Property
 
     ''' <summary>
-    ''' Starts at 1. Values other than 1, 2 or 3 are silently ignored and the old status is kept.
+    ''' Starts at lsNotRead. Values other than lsNotRead, lsRead or lsConflict are silently ignored and the old status is kept.
     ''' </summary>
     Public Property LoadStatus() As Integer
         Get
             Return m_LoadStatus
         End Get
         Set(ByVal Value As Integer)
-            ' only accept statuses 1, 2 and 3
-            If Value = 1 Or Value = 2 Or Value = 3 Then
+            ' only accept statuses lsNotRead, lsRead and lsConflict
+            If Value = enumLoadStatus.lsNotRead Or Value = enumLoadStatus.lsRead Or Value = enumLoadStatus.lsConflict Then
                 m_LoadStatus = Value
             End If
         End Set

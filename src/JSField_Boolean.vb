@@ -101,13 +101,13 @@ Public Class JSField_Boolean
     Public Overrides Sub Read(ByVal strInput As String)
         Try
             If JSSettings.ReadSettingFromSettingString(strInput, "DataType", "") = "Boolean" Then
-                Me.LoadStatus = 2
+                Me.LoadStatus = enumLoadStatus.lsRead
                 Me.GenType = CType(CInt(JSSettings.ReadSettingFromSettingString(strInput, "GenType", "")), enumFillTypes)
                 Me.m_TrueWeight = CInt(JSSettings.ReadSettingFromSettingString(strInput, "TrueWeight", ""))
                 Me.m_FalseWeight = CInt(JSSettings.ReadSettingFromSettingString(strInput, "FalseWeight", ""))
                 Me.SQLGenQuery = JSUtilities.DecodeSetting(JSSettings.ReadSettingFromSettingString(strInput, "SQLGenQuery", ""))
             Else
-                Me.LoadStatus = 3
+                Me.LoadStatus = enumLoadStatus.lsConflict
                 Me.LoadStatusDetails = "Database defines field as Boolean type, Profile defines field as " & JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
             End If
 

@@ -269,7 +269,7 @@ Public Class JSField_Date
 
         Try
             If JSSettings.ReadSettingFromSettingString(strInput, "DataType", "") = "Date" Then
-                Me.LoadStatus = 2
+                Me.LoadStatus = enumLoadStatus.lsRead
 
                 Me.GenType = CType(CInt(JSSettings.ReadSettingFromSettingString(strInput, "GenType", "")), enumFillTypes)
                 Me.m_randomStart = CDate(JSSettings.ReadSettingFromSettingString(strInput, "RandomStart", ""))
@@ -292,7 +292,7 @@ Public Class JSField_Date
                 End If
                 Me.SQLGenQuery = JSUtilities.DecodeSetting(JSSettings.ReadSettingFromSettingString(strInput, "SQLGenQuery", ""))
             Else
-                Me.LoadStatus = 3
+                Me.LoadStatus = enumLoadStatus.lsConflict
                 Me.LoadStatusDetails = "Database defines field as Date type, Profile defines field as " & JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
             End If
 

@@ -266,7 +266,7 @@ Public Class JSField_Float
                 Me.LoadStatusDetails = "Database defines field as Float type, Profile defines field as " & JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
                 Exit Sub
             End If
-            Me.LoadStatus = enumLoadStatus.lsLoaded
+            Me.LoadStatus = enumLoadStatus.lsRead
             ' GenType is stored as the enum's integer value.
             Me.GenType = CType(CType(JSSettings.ReadSettingFromSettingString(strInput, "GenType", ""), Integer), JSField.enumFillTypes)
             ' A missing or non-numeric value makes the conversion throw. Settings converted before

@@ -242,7 +242,7 @@ Public Class JSField_Integer
                 Me.LoadStatusDetails = "Database defines field as Integer type, Profile defines field as " & JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
                 Exit Sub
             End If
-            Me.LoadStatus = enumLoadStatus.lsLoaded
+            Me.LoadStatus = enumLoadStatus.lsRead
             ' GenType is stored as the enum's integer value.
             Me.GenType = CType(CType(JSSettings.ReadSettingFromSettingString(strInput, "GenType", ""), Integer), JSField.enumFillTypes)
             ' A missing or non-numeric value makes the conversion throw. Settings read before it

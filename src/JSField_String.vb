@@ -233,14 +233,14 @@ Public Class JSField_String
             Dim i As Integer
 
             ' A profile field of another data type is rejected before any setting is changed, and
-            ' LoadStatus is set to 3.
+            ' LoadStatus is set to lsConflict.
             If JSSettings.ReadSettingFromSettingString(strInput, "DataType", "") <> "String" Then
-                Me.LoadStatus = 3
+                Me.LoadStatus = enumLoadStatus.lsConflict
                 Me.LoadStatusDetails = "Database defines field as String type, Profile defines field as " & JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
                 Exit Sub
             End If
 
-            LoadStatus = 2
+            LoadStatus = enumLoadStatus.lsRead
 
             GenType = CType(JSSettings.ReadSettingFromSettingString(strInput, "GenType", ""), enumFillTypes)
             m_randomMinLength = CInt(JSSettings.ReadSettingFromSettingString(strInput, "RandomMinLen", ""))

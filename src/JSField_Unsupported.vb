@@ -26,10 +26,10 @@ Public Class JSField_Unsupported
     ''' </summary>
     Public Overrides Sub Read(ByVal strInput As String)
         If ReadSettingFromSettingString(strInput, "DataType", "") <> "Unsupported" Then
-            LoadStatus = enumLoadStatus.lsError
+            LoadStatus = enumLoadStatus.lsConflict
             LoadStatusDetails = "Database defines field as an Unsupported type, Profile defines field as " & ReadSettingFromSettingString(strInput, "DataType", "")
         Else
-            LoadStatus = enumLoadStatus.lsDiscrepant
+            LoadStatus = enumLoadStatus.lsConflict
         End If
     End Sub
     Public Overrides Function Generate(ByVal m_objDBConn As System.Data.SqlClient.SqlConnection) As String

@@ -26,7 +26,7 @@ Public MustInherit Class JSParameter
     Protected m_intGenType As enumFillTypes = enumFillTypes.ftDefault
     'Holds the SQL used to generate it's values
     Protected m_strSQLGenQuery As String
-    Private m_LoadStatus As Integer = 1
+    Private m_LoadStatus As Integer = enumLoadStatus.lsNotRead
     Private m_LoadStatusDetails As String
     Public Enum enumFillTypes
         ftDefault = 0
@@ -168,8 +168,8 @@ Public MustInherit Class JSParameter
             Return m_LoadStatus
         End Get
         Set(ByVal Value As Integer)
-            ' Values other than 1, 2 or 3 are dropped silently, keeping the previous status.
-            If Value = 1 Or Value = 2 Or Value = 3 Then m_LoadStatus = Value
+            ' Values other than lsNotRead, lsRead or lsConflict are dropped silently, keeping the previous status.
+            If Value = enumLoadStatus.lsNotRead Or Value = enumLoadStatus.lsRead Or Value = enumLoadStatus.lsConflict Then m_LoadStatus = Value
         End Set
     End Property
 

@@ -143,7 +143,7 @@ Public Class JSParameter_Boolean
                 LoadStatusDetails = "Database defines parameter as Boolean type, Profile defines parameter as " & JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
                 Exit Sub
             End If
-            LoadStatus = enumLoadStatus.lsLoadedOK
+            LoadStatus = enumLoadStatus.lsRead
             GenType = CInt(JSSettings.ReadSettingFromSettingString(strInput, "GenType", ""))
             ' A missing key yields an empty string, and CInt throws on it. GenType, already read
             ' by then, stays changed.

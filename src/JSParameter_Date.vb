@@ -342,7 +342,7 @@ Public Class JSParameter_Date
             End If
             ' The status is set before parsing. If a later value fails to convert, the fields read
             ' so far stay changed.
-            LoadStatus = enumLoadStatus.lsLoadedOK
+            LoadStatus = enumLoadStatus.lsRead
             GenType = CInt(JSSettings.ReadSettingFromSettingString(strInput, "GenType", ""))
             m_randomStart = JSSettings.ReadSettingFromSettingString(strInput, "RandomStart", "")
             m_randomEnd = JSSettings.ReadSettingFromSettingString(strInput, "RandomEnd", "")

@@ -336,7 +336,7 @@ Public Class JSParameter_Float
         GoTo Err
       End If
 
-      LoadStatus = enumLoadStatus.lsLoaded
+      LoadStatus = enumLoadStatus.lsRead
       GenType = CType(JSSettings.ReadSettingFromSettingString(strInput, "GenType", ""), JSParameter.enumFillTypes)
 
       m_randomMin = CDbl(JSSettings.ReadSettingFromSettingString(strInput, "RandomMin", ""))

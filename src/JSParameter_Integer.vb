@@ -196,12 +196,12 @@ Public Class JSParameter_Integer
             ' On a type mismatch the fields are left unchanged and only the load status reports
             ' the error.
             If JSSettings.ReadSettingFromSettingString(strInput, "DataType", "") <> "Integer" Then
-                LoadStatus = enumLoadStatus.lsError
+                LoadStatus = enumLoadStatus.lsConflict
                 LoadStatusDetails = "Database defines parameter as Integer type, Profile defines parameter as " & JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
                 Exit Sub
             End If
 
-            LoadStatus = enumLoadStatus.lsLoaded
+            LoadStatus = enumLoadStatus.lsRead
 
             GenType = CInt(JSSettings.ReadSettingFromSettingString(strInput, "GenType", ""))
             m_randomMin = CInt(JSSettings.ReadSettingFromSettingString(strInput, "RandomMin", ""))

@@ -216,11 +216,11 @@ Public Class JSParameter_String : Inherits JSParameter
         Try
             ' On a type mismatch no other setting is read, so the values already held are kept.
             If JSSettings.ReadSettingFromSettingString(strInput, "DataType", "") <> "String" Then
-                LoadStatus = 3
+                LoadStatus = enumLoadStatus.lsConflict
                 LoadStatusDetails = "Database defines parameter as String type, Profile defines parameter as " & JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
                 Exit Sub
             Else
-                LoadStatus = 2 'change from 0 to 2 (ok)
+                LoadStatus = enumLoadStatus.lsRead
             End If
             GenType = CType(JSSettings.ReadSettingFromSettingString(strInput, "GenType", ""), JSParameter.enumFillTypes)
             ' CInt throws on a missing or empty value, which stops the load at this point.

@@ -17,7 +17,7 @@ Public Class JSTable
   Private m_lngMaxRecCount As Long
   Private m_lngWriteRecordsAt As Long
   Private m_bolDelRecordsFirst As Boolean
-  Private m_LoadStatus As Integer = 1 '1 = loaded from SQL Server.  2 = loaded but not yet matched to a database server
+  Private m_LoadStatus As Integer = enumLoadStatus.lsNotRead
 #End Region
 
 #Region " PROPERTIES "
@@ -122,8 +122,8 @@ Public Class JSTable
       Return m_LoadStatus
     End Get
     Set(ByVal Value As Integer)
-      ' Any value other than 1 or 2 is ignored and the current status is kept.
-      If Value = 1 Or Value = 2 Then
+      ' Any value other than lsNotRead or lsRead is ignored and the current status is kept.
+      If Value = enumLoadStatus.lsNotRead Or Value = enumLoadStatus.lsRead Then
         m_LoadStatus = Value
       End If
     End Set

@@ -153,7 +153,7 @@ Public Class JSTables
 					objJSTab.MinRecCount = JSSettings.ReadSettingFromSettingString(strLine, "MinRecCount", "")
 					objJSTab.MaxRecCount = JSSettings.ReadSettingFromSettingString(strLine, "MaxRecCount", "")
 					objJSTab.WriteRecordsAt = JSSettings.ReadSettingFromSettingString(strLine, "WriteRecordsAt", "")
-					objJSTab.LoadStatus = enumLoadStatus.lsLoaded
+					objJSTab.LoadStatus = enumLoadStatus.lsRead
 					objJSTab.Fields.Read(objRead, TFConversions.JS_CInt(JSSettings.ReadSettingFromSettingString(strLine, "FieldCount", "")))
 				Else
 					' The field lines of an unknown table are still consumed, so the next ReadLine

@@ -142,7 +142,7 @@ Public Class JSStoredProcedures
                     objStoredProc.Gen = JS_CBool(JSSettings.ReadSettingFromSettingString(strInput, "Generate", ""))
                     objStoredProc.MinRunCount = JSSettings.ReadSettingFromSettingString(strInput, "MinRunCount", "")
                     objStoredProc.MaxRunCount = JSSettings.ReadSettingFromSettingString(strInput, "MaxRunCount", "")
-                    objStoredProc.LoadStatus = 2
+                    objStoredProc.LoadStatus = enumLoadStatus.lsRead
                     objStoredProc.Parameters.Read(objRead, JS_CInt(JSSettings.ReadSettingFromSettingString(strInput, "ParameterCount", "")))
                 Else
                     'Write the following to the discrepancy file
@@ -983,12 +983,12 @@ Public Class JSParameter_Unsupported
     ''' <remarks></remarks>
     Public Overrides Sub Read(ByVal strInput As String)
 
-        ' A type mismatch marks the parameter lsDiscrepant and records both type descriptions.
+        ' A type mismatch marks the parameter lsConflict and records both type descriptions.
         ' Otherwise it is marked lsRead. No other settings are taken from the line.
         If JSSettings.ReadSettingFromSettingString(strInput, "DataType", "") _
         <> "Unsupported" Then
 
-            LoadStatus = enumLoadStatus.lsDiscrepant
+            LoadStatus = enumLoadStatus.lsConflict
             LoadStatusDetails = "Database defines parameter as an Unsupported type, Profile defines parameter as " & JSSettings.ReadSettingFromSettingString(strInput, "DataType", "")
 
         Else

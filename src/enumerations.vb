@@ -590,10 +590,6 @@ Public Enum enumLoadStatus As Integer
     lsNotRead = 1
     ''' <summary>Matched with the profile.</summary>
     lsRead = 2
-    lsLoaded = 2
-    lsLoadedOK = 2
     ''' <summary>The profile defines it differently; the details say how.</summary>
     lsConflict = 3
-    lsError = 3
-    lsDiscrepant = 3
 End Enum

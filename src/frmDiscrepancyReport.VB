@@ -56,20 +56,20 @@ Public Class frmDiscrepancyReport
             'Profile Definition New
             bolRepExists = False
             For Each tbl In m_JSDB.Tables
-                If tbl.LoadStatus <> 2 Then
+                If tbl.LoadStatus <> enumLoadStatus.lsRead Then
                     bolRepExists = True
                 Else
                     For Each fld In tbl.Fields
-                        If fld.LoadStatus <> 2 Then bolRepExists = True
+                        If fld.LoadStatus <> enumLoadStatus.lsRead Then bolRepExists = True
                     Next fld
                 End If
             Next tbl
             For Each prc In m_JSDB.Procedures
-                If prc.LoadStatus <> 2 Then
+                If prc.LoadStatus <> enumLoadStatus.lsRead Then
                     bolRepExists = True
                 Else
                     For Each prm In prc.Parameters
-                        If prm.LoadStatus <> 2 Then bolRepExists = True
+                        If prm.LoadStatus <> enumLoadStatus.lsRead Then bolRepExists = True
                     Next prm
                 End If
             Next prc
@@ -78,19 +78,19 @@ Public Class frmDiscrepancyReport
                 JSRepSupp.AddReportLine(rtbReport, vbCrLf & "New Database Items" & vbCrLf, Color.Blue, False, False, True, 10)
                 For Each tbl In m_JSDB.Tables
                     'Table Info
-                    If tbl.LoadStatus <> 2 Then
+                    If tbl.LoadStatus <> enumLoadStatus.lsRead Then
                         JSRepSupp.AddReportLine(rtbReport, "Table ", False, False, False, 8)
                         JSRepSupp.AddReportLine(rtbReport, tbl.TableName, True, False, False, 8)
                         JSRepSupp.AddReportLine(rtbReport, " is new in the database.  There is no definition in the profile" & vbCrLf, False, False, False, 8)
                     Else
                         For Each fld In tbl.Fields
                             'Field Info
-                            If fld.LoadStatus = 1 Then
+                            If fld.LoadStatus = enumLoadStatus.lsNotRead Then
                                 JSRepSupp.AddReportLine(rtbReport, "Field ", False, False, False, 8)
                                 JSRepSupp.AddReportLine(rtbReport, tbl.TableName & "." & fld.FieldName, True, False, False, 8)
                                 JSRepSupp.AddReportLine(rtbReport, " is new in the database.  There is no definition in the profile." & vbCrLf, False, False, False, 8)
                             End If
-                            If fld.LoadStatus = 3 Then
+                            If fld.LoadStatus = enumLoadStatus.lsConflict Then
                                 JSRepSupp.AddReportLine(rtbReport, "Field ", False, False, False, 8)
                                 JSRepSupp.AddReportLine(rtbReport, tbl.TableName & "." & fld.FieldName, True, False, False, 8)
                                 JSRepSupp.AddReportLine(rtbReport, " has been redefined." & vbCrLf, False, False, False, 8)
@@ -101,19 +101,19 @@ Public Class frmDiscrepancyReport
                 Next tbl
                 For Each prc In m_JSDB.Procedures
                     'Stored Procedure Info
-                    If prc.LoadStatus <> 2 Then
+                    If prc.LoadStatus <> enumLoadStatus.lsRead Then
                         JSRepSupp.AddReportLine(rtbReport, "Stored Procedure ", False, False, False, 8)
                         JSRepSupp.AddReportLine(rtbReport, prc.ProcName, True, False, False, 8)
                         JSRepSupp.AddReportLine(rtbReport, " is new in the database.  There is no definition in the profile" & vbCrLf, False, False, False, 8)
                     Else
                         For Each prm In prc.Parameters
                             'Parameter Info
-                            If prm.LoadStatus = 1 Then
+                            If prm.LoadStatus = enumLoadStatus.lsNotRead Then
                                 JSRepSupp.AddReportLine(rtbReport, "Parameter ", False, False, False, 8)
                                 JSRepSupp.AddReportLine(rtbReport, prc.ProcName & "." & prm.ParameterName, True, False, False, 8)
                                 JSRepSupp.AddReportLine(rtbReport, " is new in the database.  There is no definition in the profile." & vbCrLf, False, False, False, 8)
                             End If
-                            If prm.LoadStatus = 3 Then
+                            If prm.LoadStatus = enumLoadStatus.lsConflict Then
                                 JSRepSupp.AddReportLine(rtbReport, "Parameter ", False, False, False, 8)
                                 JSRepSupp.AddReportLine(rtbReport, prc.ProcName & "." & prm.ParameterName, True, False, False, 8)
                                 JSRepSupp.AddReportLine(rtbReport, " has been redefined." & vbCrLf, False, False, False, 8)

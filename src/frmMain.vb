@@ -477,12 +477,12 @@ Partial Public Class frmMain
         Dim blnDiscrepancies As Boolean = False
         Dim objTable As JSTable
         For Each objTable In objJSDB.Tables
-            If objTable.LoadStatus <> 2 Then
+            If objTable.LoadStatus <> enumLoadStatus.lsRead Then
                 blnDiscrepancies = True
             Else
                 Dim objField As JSField
                 For Each objField In objTable.Fields
-                    If objField.LoadStatus <> 2 Then
+                    If objField.LoadStatus <> enumLoadStatus.lsRead Then
                         blnDiscrepancies = True
                     End If
                 Next
@@ -491,11 +491,11 @@ Partial Public Class frmMain
         Dim objSP As JSStoredProcedure
         Dim objParam As JSParameter
         For Each objSP In objJSDB.Procedures
-            If objSP.LoadStatus <> 2 Then
+            If objSP.LoadStatus <> enumLoadStatus.lsRead Then
                 blnDiscrepancies = True
             Else
                 For Each objParam In objSP.Parameters
-                    If objParam.LoadStatus <> 2 Then
+                    If objParam.LoadStatus <> enumLoadStatus.lsRead Then
                         blnDiscrepancies = True
                     End If
                 Next
