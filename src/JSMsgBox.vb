@@ -1,9 +1,6 @@
 Option Strict Off
 
 Imports System.Windows.Forms
-Imports System.Runtime.InteropServices
-Imports System.Windows.Forms.VisualStyles
-Imports Microsoft.win32
 
 ''' <summary>
 ''' Helpers that give form controls one colour scheme and select combo items by their text.

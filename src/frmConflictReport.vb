@@ -1,6 +1,5 @@
 Option Compare Text
 
-Imports System.Drawing.Printing
 Imports JumpStart.JSRepSupp
 
 ''' <summary>

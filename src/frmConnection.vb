@@ -2,7 +2,6 @@ Option Strict On
 Option Explicit On
 Imports System
 Imports System.Data.SqlClient
-Imports System.Data.DataTable
 
 Public Class frmConnection
     Inherits JSMasterWindow

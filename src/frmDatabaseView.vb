@@ -1,5 +1,4 @@
 Option Explicit On
-Imports ICSharpCode.SharpZipLib.Zip
 
 Public Class frmDatabaseView
 

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Partial Public Class frmMain
 
     Public Sub New()
