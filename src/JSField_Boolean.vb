@@ -82,8 +82,8 @@ Public Class JSField_Boolean
             strLine = strLine & "&FieldName=" & Me.FieldName
             strLine = strLine & "&DataType=Boolean"
             strLine = strLine & "&GenType=" & CInt(Me.GenType)
-            strLine = strLine & "&TrueWeight=" & CInt(Me.m_TrueWeight)
-            strLine = strLine & "&FalseWeight=" & CInt(Me.m_FalseWeight)
+            strLine = strLine & "&TrueWeight=" & Me.m_TrueWeight
+            strLine = strLine & "&FalseWeight=" & Me.m_FalseWeight
             strLine = strLine & "&SQLGenQuery=" & JSUtilities.EncodeSetting(SQLGenQuery)
 
             objWrite.WriteLine(strLine)

@@ -230,10 +230,10 @@ Public Class JSField_Date
             strLine = strLine & "&FieldName=" & Me.FieldName
             strLine = strLine & "&DataType=Date"
             strLine = strLine & "&GenType=" & CInt(Me.GenType)
-            strLine = strLine & "&RandomStart=" & CDate(Me.m_randomStart)
-            strLine = strLine & "&RandomEnd=" & CDate(Me.m_randomEnd)
-            strLine = strLine & "&IncrementingStart=" & CDate(Me.m_incrementingStart)
-            strLine = strLine & "&IncrementingBy=" & CInt(Me.m_incrementingBy)
+            strLine = strLine & "&RandomStart=" & Me.m_randomStart
+            strLine = strLine & "&RandomEnd=" & Me.m_randomEnd
+            strLine = strLine & "&IncrementingStart=" & Me.m_incrementingStart
+            strLine = strLine & "&IncrementingBy=" & Me.m_incrementingBy
             strLine = strLine & "&IncrementingUnit=" & CInt(Me.m_incrementingUnit)
             strLine = strLine & "&FieldSelect=" & Me.m_strFieldSelectValue
             ' Bands are written as weight~min~max and joined by "|". The literal "Nothing" marks
@@ -241,7 +241,7 @@ Public Class JSField_Date
             strLine = strLine & "&RandomWeights="
             If udtRandomWeights Is Nothing = False AndAlso udtRandomWeights.Length > 0 Then
                 For i As Integer = LBound(udtRandomWeights) To UBound(udtRandomWeights)
-                    strLine = strLine & CDbl(udtRandomWeights(i).dblWeight) & "~" & CDate(udtRandomWeights(i).datMin) & "~" & CDate(udtRandomWeights(i).datMax) & "|"
+                    strLine = strLine & udtRandomWeights(i).dblWeight & "~" & udtRandomWeights(i).datMin & "~" & udtRandomWeights(i).datMax & "|"
                 Next
                 ' Drops the "|" left after the last band.
                 strLine = Left(strLine, Len(strLine) - 1)

@@ -5,7 +5,7 @@ Public NotInheritable Class JSRandoms
         Try
             ' Each overload keeps its own generator, created once on its first call and seeded
             ' from the current millisecond.
-            Static ro As Random = New Random(TFConversions.JS_CInt(Date.Now.Millisecond))
+            Static ro As Random = New Random(Date.Now.Millisecond)
             Return ro.Next
         Catch e As Exception
             tfe = New TFError(False)
@@ -16,7 +16,7 @@ Public NotInheritable Class JSRandoms
     Public Shared Function rnd(ByVal maxValue As Integer) As Integer
         Dim tfe As TFError
         Try
-            Static ro As Random = New Random(TFConversions.JS_CInt(Date.Now.Millisecond))
+            Static ro As Random = New Random(Date.Now.Millisecond)
             ' maxValue + 1 makes the bound inclusive, so rnd(6) returns 0 to 6.
             Return ro.Next(maxValue + 1)
         Catch e As Exception
@@ -29,7 +29,7 @@ Public NotInheritable Class JSRandoms
                                  ByVal maxValue As Integer) As Integer
         Dim tfe As TFError
         Try
-            Static ro As Random = New Random(TFConversions.JS_CInt(Date.Now.Millisecond))
+            Static ro As Random = New Random(Date.Now.Millisecond)
             ' Both ends are inclusive, so rnd(1, 6) returns 1 to 6.
             Return ro.Next(minValue, maxValue + 1)
         Catch e As Exception
@@ -51,7 +51,7 @@ Public NotInheritable Class JSRandoms
                                ByVal maxValue As Double) As Double
         Dim tfe As TFError
         Try
-            Static ro As Random = New Random(TFConversions.JS_CInt(Date.Now.Millisecond))
+            Static ro As Random = New Random(Date.Now.Millisecond)
             ' NextDouble is below 1, so the result can equal minValue but never maxValue.
             Return (ro.NextDouble * (maxValue - minValue)) + minValue
         Catch e As Exception

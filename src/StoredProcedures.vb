@@ -610,17 +610,17 @@ Public Class JSStoredProcedure
                         strFillType = TypeName(objParameter)
 
                         If strFillType = "JSParameter_Float" Then
-                            cmdCommand.Parameters(objParameter.ParameterName).Value = CType(CStr(objParameter.Generate(objDBConn)), Decimal)
+                            cmdCommand.Parameters(objParameter.ParameterName).Value = CType(objParameter.Generate(objDBConn), Decimal)
                         ElseIf strFillType = "JSParameter_String" Then
-                            cmdCommand.Parameters(objParameter.ParameterName).Value = CStr(objParameter.Generate(objDBConn))
+                            cmdCommand.Parameters(objParameter.ParameterName).Value = objParameter.Generate(objDBConn)
                         ElseIf strFillType = "JSParameter_Integer" Then
                             cmdCommand.Parameters(objParameter.ParameterName).Value = CInt(objParameter.Generate(objDBConn))
                         ElseIf strFillType = "JSParameter_Boolean" Then
-                            cmdCommand.Parameters(objParameter.ParameterName).Value = CType(CStr(objParameter.Generate(objDBConn)), Boolean)
+                            cmdCommand.Parameters(objParameter.ParameterName).Value = CType(objParameter.Generate(objDBConn), Boolean)
                         ElseIf strFillType = "JSParameter_Date" Then
                             cmdCommand.Parameters(objParameter.ParameterName).Value = CDate(objParameter.Generate(objDBConn))
                         Else
-                            cmdCommand.Parameters(objParameter.ParameterName).Value = CStr(objParameter.Generate(objDBConn))
+                            cmdCommand.Parameters(objParameter.ParameterName).Value = objParameter.Generate(objDBConn)
                         End If
 
                     End If

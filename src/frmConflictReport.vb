@@ -685,7 +685,7 @@ Public Class frmConflictReport
         Try
             ' Print as much text as can fit on a page. The return value is the index
             ' of the first character on the next page.
-            m_nFirstCharOnPage = Me.rtbReportPrint.FormatRange(False, e, CType(m_nFirstCharOnPage, Integer), Me.rtbReportPrint.TextLength)
+            m_nFirstCharOnPage = Me.rtbReportPrint.FormatRange(False, e, m_nFirstCharOnPage, Me.rtbReportPrint.TextLength)
 
             ' Check if there are more pages to print
             If (m_nFirstCharOnPage < Me.rtbReportPrint.TextLength) Then

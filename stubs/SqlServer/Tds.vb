@@ -273,11 +273,11 @@ Public Class TdsReader
             Case &H6D : Return If(n = 4, CObj(BitConverter.ToSingle(Bytes(4), 0)), BitConverter.ToDouble(Bytes(8), 0))
             Case &H6E
                 If n = 4 Then Return I32() / 10000D
-                Dim hi = CLng(I32()), lo = CLng(CUInt(I32() And &HFFFFFFFFL))
+                Dim hi = CLng(I32()), lo = I32() And &HFFFFFFFFL
                 Return ((hi << 32) Or lo) / 10000D
             Case Else ' &H6F datetime
                 If n = 4 Then Dim days = U16() : Return #1/1/1900#.AddDays(days).AddMinutes(U16())
-                Dim dd = I32(), t = CLng(CUInt(I32() And &HFFFFFFFFL))
+                Dim dd = I32(), t = I32() And &HFFFFFFFFL
                 Return #1/1/1900#.AddDays(dd).AddTicks(CLng(Math.Round(t * TimeSpan.TicksPerSecond / 300.0)))
         End Select
     End Function
