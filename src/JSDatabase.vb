@@ -336,7 +336,7 @@ Public Class JSDatabase
     End Function
 
     Public Sub SetTableGenOrder(ByVal strTabs() As String)
-        Dim i, j, k, m As Integer
+        Dim i, j As Integer
         Dim bolFound As Boolean
         Dim strCurList() As String
 
@@ -404,7 +404,7 @@ Public Class JSDatabase
     End Function
 
     Public Sub SetProcGenOrder(ByVal strProcs() As String)
-        Dim i, j, k, m As Integer
+        Dim i, j As Integer
         Dim bolFound As Boolean
         Dim strCurList() As String
         Try
@@ -441,7 +441,6 @@ Public Class JSDatabase
     End Sub
 
     Public Sub WriteProfile(ByVal strFilename As String)
-        Dim objFSO As System.IO.File
         Dim objFile As System.IO.StreamWriter
 
         Try
@@ -460,7 +459,6 @@ Public Class JSDatabase
             objFile.WriteLine("ProcOrder=" & Join(m_strProcGenOrder, "|"))
             objFile.Close()
             objFile = Nothing
-            objFSO = Nothing
             m_strBaseFileName = strFilename
             ' Saving marks the profile unchanged.
             m_bolDataChanged = False
@@ -473,7 +471,6 @@ Public Class JSDatabase
 
     Public Sub ReadProfile(ByVal strFilename As String, Optional ByVal strConnectString As String = "")
         Try
-            Dim objFSO As System.IO.File
             Dim objFile As System.IO.StreamReader
             Dim strLine As String
 
@@ -513,7 +510,6 @@ Public Class JSDatabase
             End If
             objFile.Close()
             objFile = Nothing
-            objFSO = Nothing
             ' ReadDatabase and the Set...GenOrder calls set DataChanged. A freshly loaded profile
             ' counts as unchanged.
             m_bolDataChanged = False

@@ -310,7 +310,6 @@ Public Class JSField_Date
     ''' </summary>
     Public Overrides Function Generate(ByVal m_objDBConn As SqlClient.SqlConnection) As String
         Dim strValue As String
-        Dim objValue As Object
 
         Try
             Select Case Me.GenType
@@ -335,12 +334,7 @@ Public Class JSField_Date
                     strValue = Generate_FromSQL(m_objDBConn, SQLGenQuery)
 
                 Case enumFillTypes.ftFieldSelect
-                    objValue = Me.Generate_FieldSelect(m_objDBConn)
-                    If objValue Is Nothing Then
-                        strValue = Nothing
-                    Else
-                        strValue = objValue.ToString
-                    End If
+                    strValue = Me.Generate_FieldSelect(m_objDBConn)
 
             End Select
 
@@ -370,11 +364,8 @@ Public Class JSField_Date
     End Function
 
     Private Function Generate_Random() As String
-        Dim strValue As String
-
         Try
-            strValue = ToSQLDate(JSRandoms.rnd(m_randomStart, m_randomEnd))
-            Return strValue
+            Return ToSQLDate(JSRandoms.rnd(m_randomStart, m_randomEnd))
 
         Catch e As Exception
             Me.m_objMyDB.AbortGen = True
@@ -393,7 +384,6 @@ Public Class JSField_Date
         Dim dblTotalWeight As Double
         Dim dblRunningWeight As Double
         Dim dblRandomPoint As Double
-        Dim datRandomValue As Date
         Dim udtCurWeight As typRANDOMWEIGHT
 
         Try
@@ -407,8 +397,7 @@ Public Class JSField_Date
             For Each udtCurWeight In udtRandomWeights
                 dblRunningWeight = dblRunningWeight + udtCurWeight.dblWeight
                 If dblRunningWeight >= dblRandomPoint Then
-                    datRandomValue = JSRandoms.rnd(udtCurWeight.datMin, udtCurWeight.datMax)
-                    Return ToSQLDate(datRandomValue)
+                    Return ToSQLDate(JSRandoms.rnd(udtCurWeight.datMin, udtCurWeight.datMax))
                 End If
             Next
 

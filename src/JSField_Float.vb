@@ -302,7 +302,6 @@ Public Class JSField_Float
 
     Public Overrides Function Generate(ByVal m_objDBConn As System.Data.SqlClient.SqlConnection) As String
         Dim retval As String
-        Dim objGen As Object
 
         Try
             Select Case Me.GenType
@@ -328,12 +327,7 @@ Public Class JSField_Float
                     retval = Me.Generate_FromSQL(m_objDBConn, Me.SQLGenQuery)
 
                 Case enumFillTypes.ftFieldSelect
-                    objGen = Me.Generate_FieldSelect(m_objDBConn)
-                    If objGen Is Nothing Then
-                        retval = Nothing
-                    Else
-                        retval = objGen.ToString
-                    End If
+                    retval = Me.Generate_FieldSelect(m_objDBConn)
 
             End Select
             ' A missing value is written as Null. Only an exception before this line keeps the
@@ -374,8 +368,6 @@ Public Class JSField_Float
 
         Dim dblTargetWeight As Double
         Dim dblRunningWeight As Double
-        Dim dblVal As Double
-        Dim strVal As String
 
         Try
             ' With no bands set, For Each over Nothing throws, and the handler aborts generation.
@@ -392,9 +384,7 @@ Public Class JSField_Float
             For Each udtDetail In udtRandomWeights
                 dblRunningWeight += udtDetail.dblWeight
                 If dblRunningWeight >= dblTargetWeight Then
-                    dblVal = JSRandoms.rnd(udtDetail.sngMin, udtDetail.sngMax)
-                    strVal = dblVal.ToString
-                    Return (strVal)
+                    Return JSRandoms.rnd(udtDetail.sngMin, udtDetail.sngMax).ToString
                 End If
             Next
 

@@ -278,7 +278,6 @@ Public Class JSField_Integer
 
     Public Overrides Function Generate(ByVal m_objDBConn As System.Data.SqlClient.SqlConnection) As String
         Dim retval As String
-        Dim objGen As Object
 
         Try
             Select Case Me.GenType
@@ -304,12 +303,7 @@ Public Class JSField_Integer
                     retval = Me.Generate_FromSQL(m_objDBConn, Me.SQLGenQuery)
 
                 Case enumFillTypes.ftFieldSelect
-                    objGen = Me.Generate_FieldSelect(m_objDBConn)
-                    If objGen Is Nothing Then
-                        retval = Nothing
-                    Else
-                        retval = objGen.ToString()
-                    End If
+                    retval = Me.Generate_FieldSelect(m_objDBConn)
 
             End Select
             ' A missing value is written as Null. Only an exception before this line keeps the
@@ -333,11 +327,8 @@ Public Class JSField_Integer
     ' Private Subs and Functions
     ' *****************************************************
     Private Function Generate_Random() As String
-        Dim strVal As String
-
         Try
-            strVal = JSRandoms.rnd(m_randomMin, m_randomMax).ToString
-            Return (strVal)
+            Return JSRandoms.rnd(m_randomMin, m_randomMax).ToString
 
         Catch ex As Exception
             m_objMyDB.AbortGen = True
@@ -353,8 +344,6 @@ Public Class JSField_Integer
 
         Dim dblTargetWeight As Double
         Dim dblRunningWeight As Double
-        Dim intVal As Integer
-        Dim strVal As String
 
         Try
             ' With no bands set, For Each over Nothing throws, and the handler aborts generation.
@@ -371,9 +360,7 @@ Public Class JSField_Integer
             For Each udtDetail In udtRandomWeights
                 dblRunningWeight += udtDetail.dblWeight
                 If dblRunningWeight >= dblTargetWeight Then
-                    intVal = JSRandoms.rnd(udtDetail.intMin, udtDetail.intMax)
-                    strVal = intVal.ToString
-                    Return (strVal)
+                    Return JSRandoms.rnd(udtDetail.intMin, udtDetail.intMax).ToString
                 End If
             Next
 

@@ -298,11 +298,11 @@ Public Class JSField_String
                 Case enumFillTypes.ftFromSQL
                     strReturn = Generate_FromSQL(m_objDBConn, SQLGenQuery)
                 Case enumFillTypes.ftFieldSelect
-                    Dim tempStr As Object = Generate_FieldSelect(m_objDBConn)
-                    If tempStr Is Nothing Then
+                    Dim strSelected As String = Generate_FieldSelect(m_objDBConn)
+                    If strSelected Is Nothing Then
                         strReturn = Nothing
                     Else
-                        strReturn = Left(tempStr.ToString, CInt(m_lngMaxLength))
+                        strReturn = Left(strSelected, CInt(m_lngMaxLength))
                     End If
 
             End Select

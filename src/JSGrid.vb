@@ -272,7 +272,6 @@ Public Class JSGrid
 	'
 	Public Sub AutoFitDataGrid()
 
-		Dim objColumn As DataColumn					' Current column in data set
 		' Added to both the cell and header text widths.
 		Dim intPadding As Integer = 4				' Column padding
 		' Starts at 0 and ends as the sum of all fitted column widths.

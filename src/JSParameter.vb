@@ -55,9 +55,7 @@ Public MustInherit Class JSParameter
 
     Public ReadOnly Property ParameterName() As String
         Get
-            Dim strTemp As String
-            strTemp = m_strParameterName
-            Return strTemp
+            Return m_strParameterName
         End Get
     End Property
 

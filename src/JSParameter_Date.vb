@@ -454,9 +454,7 @@ Public Class JSParameter_Date
             For Each drLoop As typRANDOMWEIGHT In udtRandomWeights
                 cumWeights += drLoop.dblWeight
                 If cumWeights >= selPosition Then
-                    Dim datRet As Date
-                    datRet = JSRandoms.rnd(drLoop.datMin, drLoop.datMax)
-                    Return datRet.ToString
+                    Return JSRandoms.rnd(drLoop.datMin, drLoop.datMax).ToString
                 End If
             Next
         Catch e As Exception

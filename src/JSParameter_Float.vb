@@ -477,8 +477,7 @@ Err:
         dblCur += data.dblWeight
         If dblCur >= dblRand Then
           ' Here is our data value range
-          Dim dblAns As Double = JSRandoms.rnd(data.sngMin, data.sngMax)
-          Return dblAns.ToString()
+          Return JSRandoms.rnd(data.sngMin, data.sngMax).ToString()
         End If
       Next data
 

@@ -269,7 +269,6 @@ Public Class JSParameter_Integer
     Private Function Generate_WeightedRandom() As String
         Try
             Dim i As Integer
-            Dim intValue As Integer
             Dim dblIncrementals, dblTotalPercent As Double
 
             For i = LBound(udtRandomWeights) To UBound(udtRandomWeights)
@@ -284,8 +283,7 @@ Public Class JSParameter_Integer
             For Each udtTempRamdomWeight As typRANDOMWEIGHT In udtRandomWeights
                 dblIncrementals += udtTempRamdomWeight.dblWeight
                 If dblIncrementals >= dblRandWeightTarget Then
-                    intValue = JSRandoms.rnd(udtTempRamdomWeight.intMin, udtTempRamdomWeight.intMax)
-                    Return intValue.ToString()
+                    Return JSRandoms.rnd(udtTempRamdomWeight.intMin, udtTempRamdomWeight.intMax).ToString()
                 End If
             Next
         Catch ex As Exception

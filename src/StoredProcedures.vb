@@ -529,7 +529,6 @@ Public Class JSStoredProcedure
         Dim i As Integer
         Dim p As SqlParameter
         Dim j As Integer
-        Dim k As Long
         Dim intCall As Integer
         Dim strFillType As String
         Dim obParam As JSParameter
@@ -545,7 +544,6 @@ Public Class JSStoredProcedure
                 objParameter.Reset(objDBConn)
             Next
 
-            k = 0
             ' The stored counts are Long, but CInt throws OverflowException when one is outside
             ' the Int32 range. That exception is caught below and aborts generation for this
             ' procedure.

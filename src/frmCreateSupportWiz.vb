@@ -504,9 +504,7 @@ Public Class frmCreateSupportWiz
     Private Sub ProcessFile(ByVal strFilename As String, ByVal objDB As System.Data.SqlClient.SqlConnection)
         Dim objDBCmd As New System.Data.SqlClient.SqlCommand
         Dim strBuff As New TFStringCat(50)
-        Dim bolFirstPass As Boolean = True
         Dim intCount As Integer = 0
-        Dim sFile As System.IO.File
         Dim sReader As System.IO.StreamReader
         Dim strCmd As String
 
@@ -545,7 +543,6 @@ Public Class frmCreateSupportWiz
             strBuff.Reset()
             sReader.Close()
             sReader = Nothing
-            sFile = Nothing
 
         Catch ex As Exception
             If Not sReader Is Nothing Then sReader.Close()
@@ -562,9 +559,6 @@ Public Class frmCreateSupportWiz
         Dim bolHasIncrement As Boolean
         Dim objDBCmd As New System.Data.SqlClient.SqlCommand
         Dim strBuff As New TFStringCat(50)
-        Dim bolFirstPass As Boolean = True
-        Dim intCount As Integer = 0
-        Dim sFile As System.IO.File
         Dim sReader As System.IO.StreamReader
 
         Dim strColNames As String
@@ -627,7 +621,6 @@ Public Class frmCreateSupportWiz
             strBuff.Reset()
             sReader.Close()
             sReader = Nothing
-            sFile = Nothing
 
         Catch ex As Exception
             If Not sReader Is Nothing Then sReader.Close()

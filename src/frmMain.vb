@@ -256,7 +256,7 @@ Partial Public Class frmMain
             ' Mono's shell execute no longer opens documents; on Unix xdg-open hands the file to the system's viewer.
             If Environment.OSVersion.Platform = PlatformID.Unix Then objProcessInfo = New System.Diagnostics.ProcessStartInfo("xdg-open", """" & fiJSHelp.FullName & """")
             objProcessInfo.WindowStyle = ProcessWindowStyle.Normal
-            Dim objProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(objProcessInfo)
+            System.Diagnostics.Process.Start(objProcessInfo)
 
         Catch
             Dim objMessageBox As New JSMessageBox

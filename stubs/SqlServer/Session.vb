@@ -337,7 +337,7 @@ Public Class Session
                     w.EnvChange(1, db, old)
                     DoneOk(inProc)
                 Case "begin", "commit", "rollback"
-                    Execute(If(f = "begin", "begin", f))
+                    Execute(f)
                     DoneOk(inProc)
                 Case "print", "dbcc" : DoneOk(inProc)
                 Case "raiserror" : Throw New TdsError(50000, If(s.Count > 2 AndAlso s(2).K = "s"c, s(2).T, "raiserror"))
