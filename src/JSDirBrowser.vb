@@ -33,7 +33,7 @@ Public Class JSDirBrowser
             Path = strPath
         End Get
         Set(ByVal Value As String)
-            Dim strArray As String
+            Dim strPart As String
             Dim NodeCol As Windows.Forms.TreeNodeCollection
             Dim expNode As System.Windows.Forms.TreeNode
             Dim foundNode As Boolean
@@ -41,10 +41,10 @@ Public Class JSDirBrowser
             Dim Node As System.Windows.Forms.TreeNode
             ' Matching is case-sensitive and stops at the first part with no node. The deepest
             ' match is selected, so a trailing "\" only adds an empty part that matches nothing.
-            For Each strArray In Split(Value, "\", -1, CompareMethod.Binary)
+            For Each strPart In Split(Value, "\", -1, CompareMethod.Binary)
                 foundNode = False
                 For Each Node In NodeCol
-                    If Node.Text = strArray Then
+                    If Node.Text = strPart Then
                         foundNode = True
                         Exit For
                     End If

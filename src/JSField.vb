@@ -238,7 +238,7 @@ Public MustInherit Class JSField
         'opens the query in strSQLGenQuery, expands it for any formatting variables, and returns the 
         'first value found
         Try
-            Dim strFinalQuery As String
+            Dim strResult As String
             Dim cmdSQL As SqlClient.SqlCommand
             cmdSQL = New SqlClient.SqlCommand()
             cmdSQL.Connection = m_objDBConn
@@ -251,21 +251,21 @@ Public MustInherit Class JSField
             If drcSQL.Read Then
 
                 If drcSQL.GetValue(0) Is DBNull.Value Then
-                    strFinalQuery = Nothing
+                    strResult = Nothing
                 Else
                     ' Trimmed, so padded values such as char columns come back without trailing
                     ' spaces.
-                    strFinalQuery = drcSQL.GetValue(0).ToString.Trim
+                    strResult = drcSQL.GetValue(0).ToString.Trim
                 End If
                 
             Else
-                strFinalQuery = Nothing
+                strResult = Nothing
             End If
 
             drcSQL.Close()
             drcSQL = Nothing
 
-            Return strFinalQuery
+            Return strResult
         Catch e As Exception
             m_objMyDB.AbortGen = True
             Dim tf As New TFError(False)

@@ -340,7 +340,7 @@ Public Class JSField_Integer
 
     Private Function Generate_WeightedRandom() As String
         Dim udtDetail As typRANDOMWEIGHT
-        Dim udtTotalWeight As Double
+        Dim dblTotalWeight As Double
 
         Dim dblTargetWeight As Double
         Dim dblRunningWeight As Double
@@ -348,11 +348,11 @@ Public Class JSField_Integer
         Try
             ' With no bands set, For Each over Nothing throws, and the handler aborts generation.
             For Each udtDetail In udtRandomWeights
-                udtTotalWeight += udtDetail.dblWeight
+                dblTotalWeight += udtDetail.dblWeight
             Next
             ' The target lies between 0 and the summed weight, so the weights are relative and
             ' need not total 100.
-            dblTargetWeight = JSRandoms.rnd(0.0, udtTotalWeight)
+            dblTargetWeight = JSRandoms.rnd(0.0, dblTotalWeight)
 
             ' Cumulative walk. With weights 70, 20 and 10 and a target of 85, the running sums are
             ' 70 then 90, so the second band is used. If no band reaches the target, Nothing is

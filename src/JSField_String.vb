@@ -334,17 +334,17 @@ Public Class JSField_String
 
         Try
 
-            Dim y As Integer
-            Dim x As Integer
-            Dim z As Char
+            Dim intChar As Integer
+            Dim intLength As Integer
+            Dim chrLetter As Char
 
             ' The length is drawn from the configured minimum and maximum before any cut to
             ' MaxLength.
-            x = JSRandoms.rnd(m_randomMinLength, m_randomMaxLength)
-            For y = 1 To x
+            intLength = JSRandoms.rnd(m_randomMinLength, m_randomMaxLength)
+            For intChar = 1 To intLength
                 ' Codes 65 to 90 are the uppercase letters A to Z.
-                z = ChrW(JSRandoms.rnd(65, 90))
-                Generate_Random = Generate_Random & CStr(z)
+                chrLetter = ChrW(JSRandoms.rnd(65, 90))
+                Generate_Random = Generate_Random & CStr(chrLetter)
             Next
 
         Catch ex As Exception

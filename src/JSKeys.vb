@@ -22,10 +22,10 @@ Public Class JSKeys
     ''' Returns the first key with that name, or Nothing when none matches.
     ''' </summary>
     Public Function ItemByName(ByVal strName As String) As JumpStart.JSKey
-        Dim objField As JSKey
+        Dim objKey As JSKey
         Try
-            For Each objField In List
-                If objField.KeyName = strName Then Return objField
+            For Each objKey In List
+                If objKey.KeyName = strName Then Return objKey
             Next
         Catch ex As Exception
             Dim objError As New TFError(False)

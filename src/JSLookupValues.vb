@@ -7,9 +7,9 @@ Public Class JSLookupValues
     ''' </summary>
     Public Sub New(ByVal strTableField As String, ByVal objDBConn As System.Data.SqlClient.SqlConnection)
         Dim strFields() As String = Split(strTableField, ".")
-        Dim objCmd As New System.Data.SqlClient.SqlDataAdapter
-        objCmd.SelectCommand = New System.Data.SqlClient.SqlCommand("Select " & strFields(2) & " From " & strFields(0) & "." & strFields(1), objDBConn)
-        objCmd.Fill(m_objDS)
+        Dim objAdapter As New System.Data.SqlClient.SqlDataAdapter
+        objAdapter.SelectCommand = New System.Data.SqlClient.SqlCommand("Select " & strFields(2) & " From " & strFields(0) & "." & strFields(1), objDBConn)
+        objAdapter.Fill(m_objDS)
     End Sub
     ''' <summary>
     ''' Returns Nothing for an empty table or a null value.

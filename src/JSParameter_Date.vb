@@ -394,13 +394,12 @@ Public Class JSParameter_Date
                 Case enumFillTypes.ftFromSQL
                     Return Generate_FromSQL(m_objDBConn)
                 Case enumFillTypes.ftFieldSelect
-                    Dim obtRet As Object
-                    obtRet = Generate_FieldSelect(m_objDBConn)
-                    If obtRet Is Nothing Then
+                    Dim strSelected As String = Generate_FieldSelect(m_objDBConn)
+                    If strSelected Is Nothing Then
                         ' A missing lookup value is returned as the text "Null", not as Nothing.
                         Generate = "Null"
                     Else
-                        Generate = obtRet.ToString
+                        Generate = strSelected
                     End If
                     Exit Function
                 Case enumFillTypes.ftFormatted

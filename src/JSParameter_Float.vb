@@ -400,13 +400,13 @@ Err:
         Case JSParameter.enumFillTypes.ftFromSQL
           Return Generate_FromSQL(m_objDBConn)
         Case JSParameter.enumFillTypes.ftFieldSelect
-          Dim obj As Object = Generate_FieldSelect(m_objDBConn)
+          Dim strSelected As String = Generate_FieldSelect(m_objDBConn)
           ' Return Value If Not Null
-          If obj Is Nothing Then
+          If strSelected Is Nothing Then
             ' A missing lookup value is returned as the text "Null" rather than Nothing.
             Return "Null"
           Else
-            Return obj.ToString()
+            Return strSelected
           End If
         ' Formatted values are not produced here, so this case returns Nothing.
         Case JSParameter.enumFillTypes.ftFormatted

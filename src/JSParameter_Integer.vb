@@ -243,10 +243,10 @@ Public Class JSParameter_Integer
                 Case enumFillTypes.ftIncrementing : Return Generate_Incrementing()
                 Case enumFillTypes.ftFromSQL : Return Generate_FromSQL(m_objDBConn)
                 Case enumFillTypes.ftFieldSelect
-                    Dim varTemp As Object = Generate_FieldSelect(m_objDBConn)
+                    Dim strSelected As String = Generate_FieldSelect(m_objDBConn)
                     ' A missing lookup value becomes the literal text "Null", not Nothing.
-                    If varTemp Is Nothing Then Return "Null"
-                    Return varTemp.ToString()
+                    If strSelected Is Nothing Then Return "Null"
+                    Return strSelected
                 Case enumFillTypes.ftFormatted
             End Select
         Catch ex As Exception
@@ -280,10 +280,10 @@ Public Class JSParameter_Integer
             Dim dblRandWeightTarget As Double = JSRandoms.rnd(0.0R, dblTotalPercent)
             ' Bands are checked in stored order. The first band whose running total reaches the
             ' target wins.
-            For Each udtTempRamdomWeight As typRANDOMWEIGHT In udtRandomWeights
-                dblIncrementals += udtTempRamdomWeight.dblWeight
+            For Each udtRandomWeight As typRANDOMWEIGHT In udtRandomWeights
+                dblIncrementals += udtRandomWeight.dblWeight
                 If dblIncrementals >= dblRandWeightTarget Then
-                    Return JSRandoms.rnd(udtTempRamdomWeight.intMin, udtTempRamdomWeight.intMax).ToString()
+                    Return JSRandoms.rnd(udtRandomWeight.intMin, udtRandomWeight.intMax).ToString()
                 End If
             Next
         Catch ex As Exception

@@ -147,8 +147,8 @@ Public Class JSTable
     Dim i32Size As Long
     Dim oneField As JSField
     Dim dtTableCols As DataTable
-    Dim das As SqlDataAdapter
-    Dim str As String
+    Dim objDataAdapter As SqlDataAdapter
+    Dim strColName As String
     Dim i As Integer
 
     Try
@@ -162,11 +162,11 @@ Public Class JSTable
 
 
       dtTableCols = New DataTable
-      das = New SqlDataAdapter(JSSupportDB.GetColumnsQuery(m_strTableName), objConn)
-      das.Fill(dtTableCols)
+      objDataAdapter = New SqlDataAdapter(JSSupportDB.GetColumnsQuery(m_strTableName), objConn)
+      objDataAdapter.Fill(dtTableCols)
 
       For i = 0 To dtTableCols.Rows.Count - 1
-        str = dtTableCols.Rows(i).Item("ColName").ToString
+        strColName = dtTableCols.Rows(i).Item("ColName").ToString
         i16Prec = TFProcessNull.GetInt16(dtTableCols.Rows(i).Item("Precision"))
         i16Scale = TFProcessNull.GetInt16(dtTableCols.Rows(i).Item("Scale"))
         i32Size = TFProcessNull.GetInt32(dtTableCols.Rows(i).Item("Length"))
@@ -175,13 +175,13 @@ Public Class JSTable
         ' Type names are compared in lower case. sysname columns are never added to Fields, and
         ' any other unknown type is kept as JSField_Unsupported.
         Select Case LCase(dtTableCols.Rows(i).Item("Type").ToString)
-          Case "bit" : oneField = New JSField_Boolean(str, Me.m_objMyDB, Me)
-          Case "datetime", "smalldatetime" : oneField = New JSField_Date(str, Me.m_objMyDB, Me)
-          Case "decimal", "float", "numeric", "real", "money", "smallmoney" : oneField = New JSField_Float(str, i16Prec, i16Scale, Me.m_objMyDB, Me)
-          Case "bigint", "int", "smallint", "tinyint" : oneField = New JSField_Integer(str, Me.m_objMyDB, Me)
-          Case "char", "nchar", "ntext", "nvarchar", "text", "varchar" : oneField = New JSField_String(str, i32Size, Me.m_objMyDB, Me)
+          Case "bit" : oneField = New JSField_Boolean(strColName, Me.m_objMyDB, Me)
+          Case "datetime", "smalldatetime" : oneField = New JSField_Date(strColName, Me.m_objMyDB, Me)
+          Case "decimal", "float", "numeric", "real", "money", "smallmoney" : oneField = New JSField_Float(strColName, i16Prec, i16Scale, Me.m_objMyDB, Me)
+          Case "bigint", "int", "smallint", "tinyint" : oneField = New JSField_Integer(strColName, Me.m_objMyDB, Me)
+          Case "char", "nchar", "ntext", "nvarchar", "text", "varchar" : oneField = New JSField_String(strColName, i32Size, Me.m_objMyDB, Me)
           Case "sysname" 'Do nothing - this is a system type and we are going to ignore it
-          Case Else : oneField = New JSField_Unsupported(str, Me.m_objMyDB, Me)
+          Case Else : oneField = New JSField_Unsupported(strColName, Me.m_objMyDB, Me)
         End Select
 
         If Not oneField Is Nothing Then
@@ -600,15 +600,15 @@ Public Class JSTable
     '      Returns: Boolean - true if the name in the queue, false if not
     ' Example Calls: <not typically called outside of GetProperFieldOrder>
     '##########################################################################################
-    Dim xString As Object
+    Dim objQueued As Object
 
     Try
       ' A linear scan of the queue, run for every field on every pass.
-      For Each xString In objSeqQueue
-        If xString.ToString = strName Then
+      For Each objQueued In objSeqQueue
+        If objQueued.ToString = strName Then
           Return True
         End If
-      Next xString
+      Next objQueued
 
       Return False
     Catch ex As Exception
@@ -617,31 +617,31 @@ Public Class JSTable
     End Try
   End Function
 
-  Private Function TestDependentField(ByVal str As String) As String()
-    Dim strTest() As String
-    Dim str2 As String
-    Dim astr() As String
+  Private Function TestDependentField(ByVal strText As String) As String()
+    Dim strPieces() As String
+    Dim strPiece As String
+    Dim strRefs() As String
 
     Try
-      strTest = Split(str, "%FD")
-      For Each str2 In strTest
+      strPieces = Split(strText, "%FD")
+      For Each strPiece In strPieces
         ' Only text after a "%FD" marker can name a field, so the first split piece is skipped. A
         ' piece counts only if it starts with "(" and has ")" after at least one character. For
         ' example, "x%FD(Name)y%FD(Id)" splits into "x", "(Name)y" and "(Id)" and yields Name,
         ' then Id.
-        If str2 IsNot strTest(0) AndAlso Mid(str2, 1, 1) = "(" AndAlso _
-                  str2.IndexOf(")", 2) > 0 Then
-          If astr Is Nothing Then
-            ReDim Preserve astr(0)
+        If strPiece IsNot strPieces(0) AndAlso Mid(strPiece, 1, 1) = "(" AndAlso _
+                  strPiece.IndexOf(")", 2) > 0 Then
+          If strRefs Is Nothing Then
+            ReDim Preserve strRefs(0)
           Else
-            ReDim Preserve astr(UBound(astr) + 1)
+            ReDim Preserve strRefs(UBound(strRefs) + 1)
           End If
           ' Mid is 1-based, so this starts after "(" and takes the characters up to ")". In
           ' "(Name)y" the ")" is at index 5, so the length is 4, giving "Name".
-          astr(UBound(astr)) = Mid(str2, 2, str2.IndexOf(")", 2) - 1)
+          strRefs(UBound(strRefs)) = Mid(strPiece, 2, strPiece.IndexOf(")", 2) - 1)
         End If
       Next
-      Return astr
+      Return strRefs
     Catch ex As Exception
       Dim tferr As New TFError(False)
       tferr.HandleError(ex)
@@ -651,26 +651,26 @@ Public Class JSTable
   ''' <summary>
   ''' Collects the references from every string in order. Duplicates are kept.
   ''' </summary>
-  Private Function TestDependentField(ByVal str() As String) As String()
-    Dim asth() As String
-    Dim ast() As String
-    Dim sstr As String
-    Dim sstr2 As String
+  Private Function TestDependentField(ByVal strTexts() As String) As String()
+    Dim strAllRefs() As String
+    Dim strRefs() As String
+    Dim strText As String
+    Dim strRef As String
     Try
-      For Each sstr In str
-        ast = TestDependentField(sstr)
-        If ast Is Nothing = False Then
-          For Each sstr2 In ast
-            If asth Is Nothing Then
-              ReDim Preserve asth(0)
+      For Each strText In strTexts
+        strRefs = TestDependentField(strText)
+        If strRefs Is Nothing = False Then
+          For Each strRef In strRefs
+            If strAllRefs Is Nothing Then
+              ReDim Preserve strAllRefs(0)
             Else
-              ReDim Preserve asth(UBound(asth) + 1)
+              ReDim Preserve strAllRefs(UBound(strAllRefs) + 1)
             End If
-            asth(UBound(asth)) = sstr2
+            strAllRefs(UBound(strAllRefs)) = strRef
           Next
         End If
       Next
-      Return asth
+      Return strAllRefs
     Catch ex As Exception
       Dim tferr As New TFError(False)
       tferr.HandleError(ex)

@@ -170,19 +170,19 @@ Public Class TFError
         '           LogName     - Name of Log (System or Application)
         'Returns:   True if OK
         '           False if problems
-        Dim EventLog1 As System.Diagnostics.EventLog = New System.Diagnostics.EventLog()
+        Dim objEventLog As System.Diagnostics.EventLog = New System.Diagnostics.EventLog()
 
         Try
             If System.Diagnostics.EventLog.SourceExists(AppName) = False Then
                 System.Diagnostics.EventLog.CreateEventSource(AppName, LogName)
             End If
-            EventLog1.Source = AppName
-            EventLog1.WriteEntry(Entry, EventType)
+            objEventLog.Source = AppName
+            objEventLog.WriteEntry(Entry, EventType)
             Return True
         Catch ex As Exception
             Return False
         Finally
-            EventLog1.Dispose()
+            objEventLog.Dispose()
         End Try
 
     End Function
@@ -434,27 +434,27 @@ Public Class TFBinaryTree
             m_intNodeCount += 1
             AddNode = True
         Else 'base node exists
-            Dim Thread As TFBinTreeNode
-            Thread = m_BaseNode
+            Dim objNode As TFBinTreeNode
+            objNode = m_BaseNode
             While True
-                If Thread.ToString = strValueToAdd Then 'if value already exists, increase count
-                    Thread.Count += 1
+                If objNode.ToString = strValueToAdd Then 'if value already exists, increase count
+                    objNode.Count += 1
                     Return False
-                ElseIf Thread.ToString > strValueToAdd Then
-                    If Thread.LowNode Is Nothing Then
-                        Thread.LowNode = New TFBinTreeNode(strValueToAdd)
+                ElseIf objNode.ToString > strValueToAdd Then
+                    If objNode.LowNode Is Nothing Then
+                        objNode.LowNode = New TFBinTreeNode(strValueToAdd)
                         m_intNodeCount += 1
                         Return True
                     Else
-                        Thread = Thread.LowNode
+                        objNode = objNode.LowNode
                     End If
                 Else
-                    If Thread.HighNode Is Nothing Then
-                        Thread.HighNode = New TFBinTreeNode(strValueToAdd)
+                    If objNode.HighNode Is Nothing Then
+                        objNode.HighNode = New TFBinTreeNode(strValueToAdd)
                         m_intNodeCount += 1
                         Return True
                     Else
-                        Thread = Thread.HighNode
+                        objNode = objNode.HighNode
                     End If
                 End If
             End While
@@ -462,17 +462,17 @@ Public Class TFBinaryTree
     End Function
     Public Function NodeInTree(ByVal strValueToCheck As String) As Boolean
         If m_BaseNode Is Nothing Then Return False
-        Dim Thread As TFBinTreeNode
-        Thread = m_BaseNode
+        Dim objNode As TFBinTreeNode
+        objNode = m_BaseNode
         While True
-            If Thread.ToString = strValueToCheck Then
+            If objNode.ToString = strValueToCheck Then
                 Return True
-            ElseIf Thread.ToString > strValueToCheck Then
-                Thread = Thread.LowNode
+            ElseIf objNode.ToString > strValueToCheck Then
+                objNode = objNode.LowNode
             Else
-                Thread = Thread.HighNode
+                objNode = objNode.HighNode
             End If
-            If Thread Is Nothing Then
+            If objNode Is Nothing Then
                 Return False
             End If
         End While

@@ -38,8 +38,8 @@ Public Class frmConnection
 
             Me.DialogResult = DialogResult.OK
         Catch err As Exception
-            Dim HandleError As New TFError(False)
-            HandleError.HandleError(err)
+            Dim objError As New TFError(False)
+            objError.HandleError(err)
         End Try
     End Sub
 
@@ -67,10 +67,10 @@ Public Class frmConnection
             ' This local shadows the field, so the string built here never changes
             ' ConnectionString.
             Dim strConnStr As String
-            Dim DB As String
+            Dim strDatabase As String
             Dim cmdDB As SqlDataAdapter
             Dim tblDB As DataTable
-            Dim B As Integer
+            Dim intRow As Integer
             Dim i As Integer
 
             ' There is no Initial Catalog here because the list is read before any database is
@@ -90,7 +90,7 @@ Public Class frmConnection
             ' Remember current database selection
             If Not (Me.cboDatabase.SelectedItem Is Nothing) Then
                 ' The selection is read before Items.Clear below, which drops it.
-                DB = Me.cboDatabase.SelectedItem.ToString
+                strDatabase = Me.cboDatabase.SelectedItem.ToString
             End If
 
             ' Get a list of databases
@@ -103,22 +103,22 @@ Public Class frmConnection
             Me.cboDatabase.Items.Clear()
 
             ' Build the database combo box
-            For B = 1 To tblDB.Rows.Count
-                ' B counts from 1, so rows are read at B - 1; column 0 is the database name.
-                Me.cboDatabase.Items.Add(tblDB.Rows(B - 1)(0).ToString)
+            For intRow = 1 To tblDB.Rows.Count
+                ' intRow counts from 1, so rows are read at intRow - 1; column 0 is the database name.
+                Me.cboDatabase.Items.Add(tblDB.Rows(intRow - 1)(0).ToString)
             Next
 
             ' Nothing stays selected when the remembered name is not in the new list.
             Me.cboDatabase.SelectedIndex = -1
 
             For i = 1 To Me.cboDatabase.Items.Count
-                If Me.cboDatabase.Items.Item(i - 1).ToString = DB Then
+                If Me.cboDatabase.Items.Item(i - 1).ToString = strDatabase Then
                     Me.cboDatabase.SelectedIndex = i - 1
                 End If
             Next
         Catch err As Exception
-            Dim HandleError As New TFError(False)
-            HandleError.HandleError(err)
+            Dim objError As New TFError(False)
+            objError.HandleError(err)
         End Try
 
     End Sub

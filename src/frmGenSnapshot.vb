@@ -96,47 +96,47 @@ Public Class frmGenSnapshot
     ''' The generation type and its settings, for a field or a parameter (late bound: the field and
     ''' parameter classes of one kind share these member names and enumFillTypes values).
     ''' </summary>
-    Private Function GenerationDetails(ByVal obj As Object) As String
-        Dim strKind As String = Mid(TypeName(obj), InStr(TypeName(obj), "_") + 1)
+    Private Function GenerationDetails(ByVal objItem As Object) As String
+        Dim strKind As String = Mid(TypeName(objItem), InStr(TypeName(objItem), "_") + 1)
         Dim strRet As String
         Dim dblWeights As Object, objMins As Object, objMaxs As Object
         Dim i As Integer
 
         If strKind = "Unsupported" Then Return "Null is always generated"
-        Select Case CInt(obj.GenType)
+        Select Case CInt(objItem.GenType)
             Case JSField.enumFillTypes.ftDefault
                 Return "Default"
             Case JSField.enumFillTypes.ftPureRandom
-                If strKind = "String" Then Return "Pure Random, length " & obj.RandomMinLength & " to " & obj.RandomMaxLength
-                If strKind = "Date" Then Return "Pure Random, " & obj.RandomStart & " to " & obj.RandomEnd
-                Return "Pure Random, " & obj.RandomMin & " to " & obj.RandomMax
+                If strKind = "String" Then Return "Pure Random, length " & objItem.RandomMinLength & " to " & objItem.RandomMaxLength
+                If strKind = "Date" Then Return "Pure Random, " & objItem.RandomStart & " to " & objItem.RandomEnd
+                Return "Pure Random, " & objItem.RandomMin & " to " & objItem.RandomMax
             Case JSField.enumFillTypes.ftFieldSelect
-                Return "Field Select, " & obj.FieldSelectValue
+                Return "Field Select, " & objItem.FieldSelectValue
             Case JSField.enumFillTypes.ftWeightedRandom
                 strRet = "Weighted Random"
-                If strKind = "Boolean" Then Return strRet & ", True " & obj.TrueWeight & " / False " & obj.FalseWeight
+                If strKind = "Boolean" Then Return strRet & ", True " & objItem.TrueWeight & " / False " & objItem.FalseWeight
                 ' Strings are weighted one string each, the others by bands from a minimum to a maximum.
                 If strKind = "String" Then
-                    If obj.GetStringList(dblWeights, objMins) Then
+                    If objItem.GetStringList(dblWeights, objMins) Then
                         For i = 0 To UBound(dblWeights)
                             strRet &= ", " & dblWeights(i) & ": '" & ExpandFormats(objMins(i)) & "'"
                         Next
                     End If
-                ElseIf obj.GetRandomWeights(dblWeights, objMins, objMaxs) Then
+                ElseIf objItem.GetRandomWeights(dblWeights, objMins, objMaxs) Then
                     For i = 0 To UBound(dblWeights)
                         strRet &= ", " & dblWeights(i) & ": " & objMins(i) & " to " & objMaxs(i)
                     Next
                 End If
                 Return strRet
             Case JSField.enumFillTypes.ftIncrementing
-                strRet = "Incrementing from " & obj.IncrementingStart & " by " & obj.IncrementingBy
+                strRet = "Incrementing from " & objItem.IncrementingStart & " by " & objItem.IncrementingBy
                 ' The unit names are the enumINCREMENTUNITS names without their "inc".
-                If strKind = "Date" Then strRet &= " " & Mid(obj.IncrementingUnit.ToString, 4)
+                If strKind = "Date" Then strRet &= " " & Mid(objItem.IncrementingUnit.ToString, 4)
                 Return strRet
             Case JSField.enumFillTypes.ftFormatted
-                Return "Formatted, " & ExpandFormats(obj.FormattedString)
+                Return "Formatted, " & ExpandFormats(objItem.FormattedString)
             Case JSField.enumFillTypes.ftFromSQL
-                Return "From SQL, " & obj.SQLGenQuery
+                Return "From SQL, " & objItem.SQLGenQuery
         End Select
         Return ""
     End Function

@@ -39,7 +39,7 @@ Public Class frmDisplayRecords
     Private Sub frmDisplayRecords_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim myConnection As New SqlConnection
-        Dim myDataSet As New System.Data.DataTable
+        Dim myDataTable As New System.Data.DataTable
         Dim myDA As SqlDataAdapter
 
         myConnection.ConnectionString = m_objJSDB.ConnectionString
@@ -55,13 +55,13 @@ Public Class frmDisplayRecords
 
         ' A failed query still releases the connection.
         Try
-            myDA.Fill(myDataSet)
+            myDA.Fill(myDataTable)
         Finally
             myConnection.Close()
         End Try
         ' Hides the blank new-row line, so the grid only shows existing rows.
-        myDataSet.DefaultView.AllowNew = False
-        grdDisplay.DataTable = myDataSet
+        myDataTable.DefaultView.AllowNew = False
+        grdDisplay.DataTable = myDataTable
         grdDisplay.CaptionText = "Records from " & m_strTable
         grdDisplay.AutoFitDataGrid()
 
