@@ -1,9 +1,9 @@
-Imports System.Data.SQLClient
+Imports System.Data.SqlClient
 
 Public Class JSDatabase
 
     Public Event GenProgress(ByVal sender As Object, _
-                                      ByVal e As jumpstart.JSProgressEventArgs)
+                                      ByVal e As JumpStart.JSProgressEventArgs)
     ''' <summary>
     ''' WithEvents lets the handlers at the end of the class forward the collections' GenProgress
     ''' events.
@@ -11,7 +11,7 @@ Public Class JSDatabase
     Private WithEvents m_objTables As JSTables
     Private WithEvents m_objProcs As JSStoredProcedures
     Private m_strConnectionString As String
-    Private m_objDBConn As New SQLConnection
+    Private m_objDBConn As New SqlConnection
     Private m_strDBName As String
     Private m_bolOpen As Boolean = False
     Private m_strClassName As String = "JSDatabase"
@@ -77,7 +77,7 @@ Public Class JSDatabase
 
 
     End Sub
-    Public Sub New(ByVal objConn As SqlClient.SQLConnection)
+    Public Sub New(ByVal objConn As SqlConnection)
         Me.New()
         m_objDBConn = objConn
         m_strConnectionString = objConn.ConnectionString
@@ -202,7 +202,7 @@ Public Class JSDatabase
     '    Date: 06/01/2000
     '-------------------------------------------------------------
     Private Sub ReadDatabase()
-        Dim objDataAdapter As SQLDataAdapter
+        Dim objDataAdapter As SqlDataAdapter
         Dim objTable As DataTable
         Dim i As Integer
         Dim j As Integer
@@ -223,7 +223,7 @@ Public Class JSDatabase
         ' the caller.
         Try
             objTable = New DataTable
-            objDataAdapter = New SQLDataAdapter(JSSupportDB.GetTablesQuery(), m_objDBConn)
+            objDataAdapter = New SqlDataAdapter(JSSupportDB.GetTablesQuery(), m_objDBConn)
             objDataAdapter.Fill(objTable)
             For i = 0 To objTable.Rows.Count - 1
                 m_objTables.Add(New JSTable(m_objDBConn, _
@@ -235,7 +235,7 @@ Public Class JSDatabase
                 AddToTableGenOrder(objTable.Rows(i).Item("TableName").ToString)
             Next
             objTable = New DataTable
-            objDataAdapter = New SQLDataAdapter(JSSupportDB.GetStoredProcsQuery(), m_objDBConn)
+            objDataAdapter = New SqlDataAdapter(JSSupportDB.GetStoredProcsQuery(), m_objDBConn)
             objDataAdapter.Fill(objTable)
             For i = 0 To objTable.Rows.Count - 1
                 m_objProcs.Add(New JSStoredProcedure(m_objDBConn, _
@@ -244,7 +244,7 @@ Public Class JSDatabase
                 AddToProcGenOrder(objTable.Rows(i).Item("TableName").ToString)
             Next
             objTable = New DataTable
-            objDataAdapter = New SQLDataAdapter(JSSupportDB.GetUniqueKeyQuery(), m_objDBConn)
+            objDataAdapter = New SqlDataAdapter(JSSupportDB.GetUniqueKeyQuery(), m_objDBConn)
             objDataAdapter.Fill(objTable)
             For i = 0 To objTable.Rows.Count - 1
                 strKeyName = objTable.Rows(i).Item("CONSTRAINT_NAME").ToString
@@ -266,7 +266,7 @@ Public Class JSDatabase
             objTable = New DataTable
             Dim objTab As JSTable
             For Each objTab In Me.Tables
-                objDataAdapter = New SQLDataAdapter(JSSupportDB.GetDescriptionQuery(objTab.TableName), m_objDBConn)
+                objDataAdapter = New SqlDataAdapter(JSSupportDB.GetDescriptionQuery(objTab.TableName), m_objDBConn)
                 ' Reset clears the previous table's columns and rows before each Fill, so
                 ' descriptions never carry over between tables.
                 objTable.Reset()
@@ -279,7 +279,7 @@ Public Class JSDatabase
                 objTable = New DataTable
             Next
             objTable = New DataTable
-            objDataAdapter = New SQLDataAdapter(JSSupportDB.GetForeignKeyQuery(), m_objDBConn)
+            objDataAdapter = New SqlDataAdapter(JSSupportDB.GetForeignKeyQuery(), m_objDBConn)
             objDataAdapter.Fill(objTable)
             For i = 0 To objTable.Rows.Count - 1
                 Dim strRefColumn As String = objTable.Rows(i).Item("RefCol").ToString
@@ -543,7 +543,7 @@ Public Class JSDatabase
                 End Select
             End If
             Dim strTab As String
-            Dim objCmd As SQLCommand
+            Dim objCmd As SqlCommand
             Dim objTable As JSTable
             Dim strProc As String
             Dim objProc As JSStoredProcedure
@@ -568,7 +568,7 @@ Public Class JSDatabase
                     RaiseEvent GenProgress(Me, jsgpeArgs)
                     ' Lets the form repaint the progress message before the delete runs.
                     System.Windows.Forms.Application.DoEvents()
-                    objCmd = New SQLCommand
+                    objCmd = New SqlCommand
                     objCmd.Connection = m_objDBConn
                     objCmd.CommandText = "Delete From " & strTab
                     objCmd.CommandType = CommandType.Text
@@ -635,10 +635,10 @@ Public Class JSDatabase
     ''' Child events are forwarded with their original sender, so listeners can tell which table
     ''' reported.
     ''' </summary>
-    Private Sub m_objTables_GenProgress(ByVal sender As Object, ByVal e As jumpstart.JSProgressEventArgs) Handles m_objTables.GenProgress
+    Private Sub m_objTables_GenProgress(ByVal sender As Object, ByVal e As JumpStart.JSProgressEventArgs) Handles m_objTables.GenProgress
         RaiseEvent GenProgress(sender, e)
     End Sub
-    Private Sub m_objProcs_GenProgress(ByVal sender As Object, ByVal e As jumpstart.JSProgressEventArgs) Handles m_objProcs.GenProgress
+    Private Sub m_objProcs_GenProgress(ByVal sender As Object, ByVal e As JumpStart.JSProgressEventArgs) Handles m_objProcs.GenProgress
         RaiseEvent GenProgress(sender, e)
     End Sub
     Public Sub FillCombo(ByRef cboFieldSelect As System.Windows.Forms.ComboBox, _

@@ -374,7 +374,7 @@ Public Class frmDatabaseView
 					Case "JSField_Boolean"
 						thefDefFrm = New frmDefineFieldBoolean(CType(thefField, JSField_Boolean), objJSDB)
 					Case "JSField_Date"
-						thefDefFrm = New frmDefinefieldDate(CType(thefField, JSField_Date), objJSDB)
+						thefDefFrm = New frmDefineFieldDate(CType(thefField, JSField_Date), objJSDB)
 					Case "JSField_Float"
 						thefDefFrm = New frmDefineFieldFloat(CType(thefField, JSField_Float), objJSDB)
 					Case "JSField_Integer"
@@ -408,7 +408,7 @@ Public Class frmDatabaseView
 					Case "JSParameter_Boolean"
 						thefDefFrm = New frmDefineFieldBoolean(CType(thefParameter, JSParameter_Boolean), objJSDB)
 					Case "JSParameter_Date"
-						thefDefFrm = New frmDefinefieldDate(CType(thefParameter, JSParameter_Date), objJSDB)
+						thefDefFrm = New frmDefineFieldDate(CType(thefParameter, JSParameter_Date), objJSDB)
 					Case "JSParameter_Float"
 						thefDefFrm = New frmDefineFieldFloat(CType(thefParameter, JSParameter_Float), objJSDB)
 					Case "JSParameter_Integer"
