@@ -54,13 +54,13 @@ Public Class JSParameter_Date
     ''' <summary>The start of the Incrementing sequence<summary>
     Private m_incrementingStart As Date = Date.Today
 
-    ''' <summary>The Incrementing unit<summary>
+    ''' <summary>The amount to increment by<summary>
     Private m_incrementingBy As Integer
 
     ''' <summary>The Incrementing Unit (day, month, etc)<summary>
     Private m_incrementingUnit As enumINCREMENTUNITS
 
-    ''' <summary>The Incrementing offset from the unit height<summary>
+    ''' <summary>The Incrementing offset from IncrementingStart<summary>
     Private m_IncrementingOffset As Integer
 
 #End Region
@@ -88,7 +88,7 @@ Public Class JSParameter_Date
         End Get
     End Property
 
-    ''' <summary>The Incrementing unit<summary>
+    ''' <summary>The amount to increment by<summary>
     Public ReadOnly Property IncrementingBy() As Integer
         Get
             Return Me.m_incrementingBy

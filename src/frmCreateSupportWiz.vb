@@ -179,7 +179,7 @@ Public Class frmCreateSupportWiz
                 ' Busy call.
                 JSUtilities.NotBusy(Me)
 
-                ' Set DBExists flag, used in moveToStep function
+                ' Set m_bolDBExisted, used in MoveToStep
                 m_bolDBExisted = True
 
                 Return True

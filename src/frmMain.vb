@@ -29,7 +29,7 @@ Partial Public Class frmMain
                 mnuRegisterProduct.Visible = False
             End If
 
-            'Read in the global settings form the registry
+            'Read in the global settings from Config.jsconfig
             JumpStart.JSSettings.ReadGlobalSettings()
 
             Me.Show()
