@@ -15,7 +15,7 @@ Public Class GenerationRulesTests
     Public Sub TwoBandsOfWeightOneAreEachDrawnAboutHalfTheTime()
         Dim db As New JSDatabase()
         Dim dblWeights As Double() = {1, 1}
-        Dim datFirst As Date() = {#1/1/2024#, #1/1/2025#}
+        Dim datBands As Date() = {#1/1/2024#, #1/1/2025#}
         Dim fldInt As New JSField_Integer("Qty", db, Nothing)
         fldInt.SetGenerationInfo(JSField.enumFillTypes.ftWeightedRandom, dblWeights, {1, 2}, {1, 2})
         Dim fldFloat As New JSField_Float("Amount", 10, 2, db, Nothing)
@@ -23,7 +23,7 @@ Public Class GenerationRulesTests
         Dim fldString As New JSField_String("Name", 10, db, Nothing)
         fldString.SetGenerationInfo(JSField.enumFillTypes.ftWeightedRandom, dblWeights, {"a", "b"})
         Dim fldDate As New JSField_Date("Placed", db, Nothing)
-        fldDate.SetGenerationInfo(JSField.enumFillTypes.ftWeightedRandom, dblWeights, datFirst, datFirst)
+        fldDate.SetGenerationInfo(JSField.enumFillTypes.ftWeightedRandom, dblWeights, datBands, datBands)
         Dim prmInt As New JSParameter_Integer("@Qty", db)
         prmInt.SetGenerationInfo(JSParameter.enumFillTypes.ftWeightedRandom, dblWeights, {1, 2}, {1, 2})
         Dim prmFloat As New JSParameter_Float("@Amount", 10, 2, db)
@@ -31,7 +31,7 @@ Public Class GenerationRulesTests
         Dim prmString As New JSParameter_String("@Name", 10, db)
         prmString.SetGenerationInfo(JSParameter.enumFillTypes.ftWeightedRandom, dblWeights, {"a", "b"})
         Dim prmDate As New JSParameter_Date("@Placed", db)
-        prmDate.SetGenerationInfo(JSParameter.enumFillTypes.ftWeightedRandom, dblWeights, datFirst, datFirst)
+        prmDate.SetGenerationInfo(JSParameter.enumFillTypes.ftWeightedRandom, dblWeights, datBands, datBands)
         For Each pair In {(CType(Function() fldInt.Generate(Nothing), Func(Of String)), "1"), (Function() fldFloat.Generate(Nothing), "1"),
                           (Function() fldString.Generate(Nothing), "a"), (Function() fldDate.Generate(Nothing), "2024"),
                           (Function() prmInt.Generate(Nothing), "1"), (Function() prmFloat.Generate(Nothing), "1"),

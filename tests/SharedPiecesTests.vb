@@ -81,15 +81,15 @@ Public Class SharedPiecesTests
             strLine = New StreamReader(w.BaseStream).ReadLine()
         End Using
         fld.Read(strLine)
-        Assert.Equal(2, fld.LoadStatus)
+        Assert.Equal(CInt(enumLoadStatus.lsRead), fld.LoadStatus)
         fld.Read(strLine.Replace("DataType=Float", "DataType=Integer"))
-        Assert.Equal(3, fld.LoadStatus)
+        Assert.Equal(CInt(enumLoadStatus.lsConflict), fld.LoadStatus)
         Assert.EndsWith("Profile defines field as Integer", fld.LoadStatusDetails)
         prm.Read("RecordType=Parameter&ParameterName=@Amount&DataType=String")
-        Assert.Equal(3, prm.LoadStatus)
+        Assert.Equal(CInt(enumLoadStatus.lsConflict), prm.LoadStatus)
         Dim unsupported As New JSField_Unsupported("Shape", db, Nothing)
         unsupported.Read("RecordType=Field&FieldName=Shape&DataType=Unsupported")
-        Assert.NotEqual(2, unsupported.LoadStatus)
+        Assert.NotEqual(CInt(enumLoadStatus.lsRead), unsupported.LoadStatus)
     End Sub
 
     <Fact>

@@ -179,7 +179,7 @@ Public Class StandInDatabaseTests
         Assert.Equal({"dbo.Orders", "dbo.Customer", "sales.Region"}, reread.GetTableGenOrder())
         Dim amount = CType(reread.Tables.ItemByName("dbo.Orders").Fields.ItemByName("Amount"), JSField_Float)
         Assert.Equal(JSField.enumFillTypes.ftPureRandom, amount.GenType)
-        Assert.Equal(2, amount.LoadStatus)
+        Assert.Equal(CInt(enumLoadStatus.lsRead), amount.LoadStatus)
         Assert.Equal(7.5, amount.RandomMax)
     End Sub
 

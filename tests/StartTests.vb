@@ -5,7 +5,7 @@ Public Class StartTests
     Public Sub StartsInEvaluationAndARefusedRegistrationKeepsTheLimits()
         Dim shown As New List(Of String)
         Dim frm As New frmMain
-        Dim mnuRegister As MenuItem = frm.Menu.MenuItems(2).MenuItems(1)
+        Dim mnuRegister As MenuItem = frm.mnuRegisterProduct
         ModalDialogs.Run(
             Sub()
                 frm.Show()
@@ -13,7 +13,7 @@ Public Class StartTests
                 mnuRegister.PerformClick()
                 Dim child As New Form With {.MdiParent = frm}
                 child.Show()
-                frm.Menu.MenuItems(0).MenuItems(0).PerformClick()
+                frm.mnuNew.PerformClick()
             End Sub,
             Sub(dlg)
                 If TypeOf dlg Is JSMessageBox Then
