@@ -228,7 +228,7 @@ Public Class JSFormatStringRTB
         Me.mnuHelp.Index = 19
         Me.mnuHelp.Text = "Help on this field"
         '
-        'FormatStringRTB
+        'JSFormatStringRTB
         '
         Me.ContextMenu = Me.mnuFormatted
 
@@ -277,7 +277,7 @@ Public Class JSFormatStringRTB
                     ' cannot run past the end; a % among the last two characters stays plain.
                     Select Case Me.Text.Substring(intPercentLoc + 1, 2)
                         Case "FM", "FF", "FN", "MM", "MF", "MN", "BN", "BM", "BF", _
-                        "LN", "RD", "RT", "SC", "ST", "CY", "ST", "SA", "ZP", _
+                        "LN", "RD", "RT", "SC", "ST", "CY", "SA", "ZP", _
                         "UN", "EM", "DM"
                             With Me
                                 .SelectionStart = intPercentLoc

@@ -274,8 +274,7 @@ Public Class JSGrid
 
 		' Added to both the cell and header text widths.
 		Dim intPadding As Integer = 4				' Column padding
-		' Starts at 0 and ends as the sum of all fitted column widths.
-		Dim intAvailableWidth As Integer			' Total available width in the grid
+		Dim intUsedWidth As Integer					' Sum of all fitted column widths
 		Dim intColWidth As Integer					' Required width for cell data
 		Dim intHDRColWidth As Integer				' Required width for header data
 		Dim objTableStyle As DataGridTableStyle		' Table style object
@@ -402,8 +401,8 @@ Public Class JSGrid
 				' Reset the string for next time
 				strCellData = ""
 
-				' Increase the available width
-				intAvailableWidth = intAvailableWidth + objColumnStyle.Width
+				' Increase the used width
+				intUsedWidth = intUsedWidth + objColumnStyle.Width
 
 			Next
 			'
@@ -422,13 +421,13 @@ Public Class JSGrid
 				i = 0
 			End If
 
-			If intAvailableWidth < Me.Width - i Then
+			If intUsedWidth < Me.Width - i Then
 
 				' Divides the spare width evenly and subtracts 1 per column. For a width of
 				' 500, no scroll bar, 300 used and 4 columns: 200 / 4 = 50, minus 1 gives 49
 				' each, for 496 in total. With no columns this divides by zero, CInt overflows
 				' and the outer Catch ends the fit.
-				Dim intExtra As Integer = CInt(((Me.Width - i) - intAvailableWidth) / Me.ColCount()) - 1
+				Dim intExtra As Integer = CInt(((Me.Width - i) - intUsedWidth) / Me.ColCount()) - 1
 
 				For Each objColumnStyle In Me.TableStyles(0).GridColumnStyles
 					objColumnStyle.Width += intExtra

@@ -39,11 +39,6 @@ Public Class frmDefineFieldBoolean
     End Sub
 
 
-#Region " Windows Form Designer generated code "
-
-
-#End Region
-
     Private Sub frmDefineFieldBoolean_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             If m_objFld IsNot Nothing Then

@@ -43,9 +43,6 @@ Public Class frmDiscrepancyReport
 
         Try
 
-            rtbReport.Text = ""
-            rtbReportPrint.Text = ""
-
             'Clear
             rtbReport.Text = ""
             rtbReportPrint.Text = ""
