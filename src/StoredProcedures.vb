@@ -528,14 +528,14 @@ Public Class JSStoredProcedure
         Dim cmdCommand As SqlCommand
         Dim i As Integer
         Dim p As SqlParameter
-        Dim j As Integer
+        Dim intUpdateFrequency As Integer
         Dim intCall As Integer
         Dim strFillType As String
         Dim obParam As JSParameter
 
         Try
 
-            j = JSSettings.SPGenUpdateFrequency
+            intUpdateFrequency = JSSettings.SPGenUpdateFrequency
 
             UpdateProgress("Generating Stored Procedure Calls")
 
@@ -634,11 +634,11 @@ Public Class JSStoredProcedure
 
                 If m_objMyDB.AbortGen Then Exit Sub
 
-                ' j comes from SPGenUpdateFrequency. For example, with j = 100 and 250 calls,
-                ' progress is raised at calls 100 and 200 only, and the final count of 250 is not
-                ' reported. A j of zero makes Mod throw DivideByZeroException, which the handler
-                ' below turns into an aborted run.
-                If intCall Mod j = 0 Then
+                ' With an SPGenUpdateFrequency of 100 and 250 calls, progress is raised at calls 100
+                ' and 200 only, and the final count of 250 is not reported. A frequency of zero
+                ' makes Mod throw DivideByZeroException, which the handler below turns into an
+                ' aborted run.
+                If intCall Mod intUpdateFrequency = 0 Then
                     UpdateProgress(intCall, i)
                 End If
 
