@@ -173,11 +173,11 @@ Public Class Session
 
     ' ---------------------------------------------------------------- running T-SQL
 
-    Private Function Tk(inProc As Boolean) As Integer
+    Private Function DoneToken(inProc As Boolean) As Integer
         Return If(inProc, &HFF, &HFD)
     End Function
     Private Sub DoneOk(inProc As Boolean)
-        w.Done(Tk(inProc), More, 0, 0)
+        w.Done(DoneToken(inProc), More, 0, 0)
     End Sub
 
     Private Sub Fail(ex As Exception, inProc As Boolean)
@@ -193,7 +193,7 @@ Public Class Session
         End If
         Console.WriteLine($"error {num}: {msg}")
         w.ErrorToken(num, 16, msg)
-        w.Done(Tk(inProc), More Or TdsWriter.DoneError, 0, 0)
+        w.Done(DoneToken(inProc), More Or TdsWriter.DoneError, 0, 0)
     End Sub
 
     Public Sub RunBatch(text As String, vars As Dictionary(Of String, PVar), inProc As Boolean)
@@ -232,7 +232,7 @@ Public Class Session
             For k = 0 To ss.Count - 1
                 Dim n = b.BatchCommands(k).RecordsAffected, verb = ss(k).W(0)
                 If n >= 0 Then
-                    w.Done(Tk(inProc), More Or If(noCount, 0, TdsWriter.DoneCount), {&HC3, &HC5, &HC4}(Array.IndexOf({"insert", "update", "delete"}, verb)), n)
+                    w.Done(DoneToken(inProc), More Or If(noCount, 0, TdsWriter.DoneCount), {&HC3, &HC5, &HC4}(Array.IndexOf({"insert", "update", "delete"}, verb)), n)
                 ElseIf Not cancelled Then
                     RunStmt(ss(k), Nothing, inProc) ' a failed one runs again on its own, for its error
                 End If
@@ -461,10 +461,10 @@ Public Class Session
         Dim verb = st.W(0), counted = If(noCount, 0, TdsWriter.DoneCount)
         If cols Is Nothing Then
             Dim cur = Array.IndexOf({"select", "insert", "delete", "update"}, verb)
-            w.Done(Tk(inProc), More Or If(affected < 0, 0, counted), If(cur < 0, 0, {&HC1, &HC3, &HC4, &HC5}(cur)), Math.Max(affected, 0))
+            w.Done(DoneToken(inProc), More Or If(affected < 0, 0, counted), If(cur < 0, 0, {&HC1, &HC3, &HC4, &HC5}(cur)), Math.Max(affected, 0))
         Else
             SendRows(cols, types, rows, names)
-            w.Done(Tk(inProc), More Or counted, &HC1, rows.Count)
+            w.Done(DoneToken(inProc), More Or counted, &HC1, rows.Count)
         End If
     End Sub
 
