@@ -310,7 +310,7 @@ Public Class JSGrid
 
 
 		Dim strCurrentCell As String				' Contents of the current cell
-		Dim i As Integer							' Width of the vertical scroll bar
+		Dim intScrollBarWidth As Integer			' Width of the vertical scroll bar
 
 		' Iterate through the data tables columns and add a matching grid column for each one
 		For Each oColumn As DataColumn In objDataTable.Columns
@@ -416,18 +416,18 @@ Public Class JSGrid
 			If Me.VisibleRowCount() <= Me.RowCount() Then
 				' RowCount here is this class's table row count. The scroll bar's width is
 				' reserved when the rows fill or exceed the visible area.
-				i = Me.VertScrollBar.Width
+				intScrollBarWidth = Me.VertScrollBar.Width
 			Else
-				i = 0
+				intScrollBarWidth = 0
 			End If
 
-			If intUsedWidth < Me.Width - i Then
+			If intUsedWidth < Me.Width - intScrollBarWidth Then
 
 				' Divides the spare width evenly and subtracts 1 per column. For a width of
 				' 500, no scroll bar, 300 used and 4 columns: 200 / 4 = 50, minus 1 gives 49
 				' each, for 496 in total. With no columns this divides by zero, CInt overflows
 				' and the outer Catch ends the fit.
-				Dim intExtra As Integer = CInt(((Me.Width - i) - intUsedWidth) / Me.ColCount()) - 1
+				Dim intExtra As Integer = CInt(((Me.Width - intScrollBarWidth) - intUsedWidth) / Me.ColCount()) - 1
 
 				For Each objColumnStyle In Me.TableStyles(0).GridColumnStyles
 					objColumnStyle.Width += intExtra
