@@ -407,7 +407,7 @@ Partial Public Class frmMain
                 'Get the current filename if it hasn't been saved yet
                 If CType(ActiveMdiChild, frmDatabaseView).CurrentFileName = "" Then
                     dlgSave.InitialDirectory = JumpStart.JSSettings.DefaultDirectory
-                    dlgSave.ShowDialog()
+                    If dlgSave.ShowDialog() <> DialogResult.OK Then dlgSave.FileName = ""
                     If Not dlgSave.FileName = "" Then
                         'Write file
                         CType(ActiveMdiChild, frmDatabaseView).Write(dlgSave.FileName)

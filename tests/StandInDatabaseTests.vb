@@ -147,10 +147,13 @@ Public Class StandInDatabaseTests
                 view.tvSchema.SelectedNode = FindNode(view.tvSchema.Nodes, "Amount")
                 view.btnDefineField.PerformClick()
                 view.SetTableGenOrder()
-                ' Save and Save As, cancelled after an earlier save left a name in the dialog.
+                ' Save, Save As and Reload, cancelled after an earlier save left a name in the dialog.
                 main.dlgSave.FileName = strCancelled
                 main.mnuSave.PerformClick()
+                main.dlgSave.FileName = strCancelled
                 main.mnuSaveAs.PerformClick()
+                main.dlgSave.FileName = strCancelled
+                main.mnuReload.PerformClick()
                 view.Write(strProfile)
             End Sub,
             Sub(dlg)
@@ -166,6 +169,8 @@ Public Class StandInDatabaseTests
                     frm.lstOrder.SelectedItem = "dbo.Orders"
                     frm.btnMoveUp.PerformClick()
                     frm.btnOk.PerformClick()
+                ElseIf dlg.Text = "Reload Profile?" Then
+                    ModalDialogs.Click(dlg, "Ok")
                 Else
                     ModalDialogs.Click(dlg, "Ok")
                     ModalDialogs.Click(dlg, "Cancel")
