@@ -139,11 +139,7 @@ Public Class StandInDatabaseTests
         Dim main As New frmMain
         ModalDialogs.Run(
             Sub()
-                main.Show()
-                Dim view As New frmDatabaseView(main)
-                view.MdiParent = main
-                view.AssignDatabase(db)
-                view.Show()
+                Dim view As frmDatabaseView = ShowProfileWindow(main, db, "")
                 view.tvSchema.SelectedNode = FindNode(view.tvSchema.Nodes, "Amount")
                 view.btnDefineField.PerformClick()
                 view.SetTableGenOrder()
